@@ -301,8 +301,7 @@ Friend Class DefinitionQueryProperties
         Dim appRef As Object
         ' Gets the running application through its AppRef ProgID; its hWnd is passed so the query
         ' builder opens as a child of that window.
-        pType = Type.GetTypeFromProgID("esriFramework.AppRef")
-        appRef = Activator.CreateInstance(pType)
+        appRef = CreateObject("esriFramework.AppRef")
         Dim pApplication As IApplication
         pApplication = appRef
 

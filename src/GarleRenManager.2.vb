@@ -49,9 +49,9 @@ Partial Public Class GarleRenManager
             Dim pPropSet As IPropertySet
             pPropSet = pElemProps.CustomProperty
             Dim pSelriNexProperties As IPropertySet
-            ' The settings are nested: the element's custom property holds "SelriNexProperties",
+            ' The settings are nested: the element's custom property holds "MapLogicProperties",
             ' which holds "MapSeriesProperties".
-            pSelriNexProperties = pPropSet.GetProperty("SelriNexProperties")
+            pSelriNexProperties = pPropSet.GetProperty("MapLogicProperties")
             MapSeriesProperties = pSelriNexProperties.GetProperty("MapSeriesProperties")
             m_sIndexLayerName = MapSeriesProperties.GetProperty("IndexLayerName")
             m_bSortIndex = MapSeriesProperties.GetProperty("SortIndex")

@@ -71,8 +71,7 @@ Partial Public Class GarleRenManager
 
         'routine to draw each individual page in the map series
         'load existing application
-        Dim pAppRefType As Type = Type.GetTypeFromProgID("esriFramework.AppRef")
-        pAppRef = Activator.CreateInstance(pAppRefType)
+        pAppRef = CreateObject("esriFramework.AppRef")
         pApp = CType(pAppRef, IApplication)
         pMxDoc = CType(pApp.Document, IMxDocument)
 

@@ -16,44 +16,6 @@ Partial Public Class GarleRenManager
 
 #Region "Class Member Variables" '=========================================================
 
-    'propertysets
-    Private MapSeriesProperties As IPropertySet
-
-    'adjacent page variables
-    Private m_pMapFrame As IMapFrame 'module level map frame variable
-    Private m_pFeature As IFeature 'used to access property sets and for squared up pages etc.
-
-    Private m_dAdjacentDistanceTop As Double 'used to store the distance from the top of the current page to the left side of the adjacent
-    Private m_dAdjacentDistanceBottom As Double 'used to store the distance from the bottom of the current page to the left side of the ad
-    Private m_dAdjacentDistanceLeft As Double 'used to store the distance from the left edge of the current page to the bottom of the ad
-    Private m_dAdjacentDistanceRight As Double 'used to store distance from right side of current page to bottom of Ad
-    Private m_bAutoRotateAdjacent As Boolean 'for rotating adjacent pages labels
-    ''' <summary>
-    ''' Label rotations are in degrees and are converted to radians when applied.
-    ''' </summary>
-    Private m_lRotatateAdjacentTop As Integer 'Stores rotation of the top Adjacent page labels
-    Private m_lRotatateAdjacentBottom As Integer 'Stores rotation of the bottom Adjacent page labels
-    Private m_lRotatateAdjacentLeft As Integer 'Stores rotation of the left Adjacent page labels
-    Private m_lRotatateAdjacentRight As Integer 'Stores rotation of the right Adjacent page labels
-    Private m_bListAllAdjacent As Boolean 'Controls whether the full series name is put on title for adjacent pages... otherwise only page number
-    Private m_bLabelLeft As Boolean 'Used to force left and right to be labeled for top and bottom squared up pages respectively
-    Private m_bLabelRight As Boolean
-    Private m_bRotateAdjacentCorners As Boolean
-    Private m_bExpandNeighborSearch As Boolean
-    ''' <summary>
-    ''' Buffer distance used only when m_bExpandNeighborSearch is True.
-    ''' </summary>
-    Private m_dNeighborSearchExpansion As Double
-
-    'dynamic labels variables
-    Private m_pTextSymbolTop As ISimpleTextSymbol
-    Private m_pTextSymbolBottom As ISimpleTextSymbol
-    Private m_pTextSymbolLeft As ISimpleTextSymbol
-    Private m_pTextSymbolRight As ISimpleTextSymbol
-    ''' <summary>
-    ''' Page rotation in whole degrees, added to the ray angle in RotatedAndExtendedLine.
-    ''' </summary>
-    Private m_dPageRotation As Integer
 
 #End Region
 

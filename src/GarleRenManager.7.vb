@@ -337,8 +337,7 @@ Partial Public Class GarleRenManager
 
         ' AppRef returns the application this add-in is running in, so this only works inside
         ' that process.
-        Dim pAppRefType As System.Type = System.Type.GetTypeFromProgID("esriFramework.AppRef")
-        vTemp = System.Activator.CreateInstance(pAppRefType)
+        vTemp = CreateObject("esriFramework.AppRef")
         pApp = vTemp
 
         pMxDoc = pApp.Document

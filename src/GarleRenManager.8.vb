@@ -91,7 +91,7 @@ Partial Public Class GarleRenManager
     Private Function Quoted(ByVal InString As String) As String
         'Description
         '   Adds a double quote mark to each end of the input string.
-        Quoted = Chr$(34) & InString & Chr$(34)
+        Quoted = Chr(34) & InString & Chr(34)
 
     End Function
 

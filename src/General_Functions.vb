@@ -578,6 +578,23 @@ Partial Friend Module General_Functions
     End Function
 
     ''' <summary>
+    ''' Returns a display transformation whose device frame and bounds are the width-by-height
+    ''' bitmap. The device context is not read, so no Windows DLL is called.
+    ''' </summary>
+    Public Function CreateTransFromDC(ByVal hDC As Integer, ByVal width As Integer, ByVal height As Integer) As ESRI.ArcGIS.Geometry.ITransformation
+        Dim pBounds As IEnvelope = New Envelope
+        pBounds.PutCoords(0, 0, width, height)
+        Dim pDeviceFrame As tagRECT
+        pDeviceFrame.right = width
+        pDeviceFrame.bottom = height
+        Dim pDisplayTransformation As IDisplayTransformation = New DisplayTransformation
+        pDisplayTransformation.DeviceFrame = pDeviceFrame
+        pDisplayTransformation.Bounds = pBounds
+        pDisplayTransformation.VisibleBounds = pBounds
+        CreateTransFromDC = pDisplayTransformation
+    End Function
+
+    ''' <summary>
     ''' Picks the geometry a symbol is drawn on. A marker gets the envelope's centroid point, and a
     ''' line or text symbol gets a horizontal polyline along its bottom edge. Any other symbol gets
     ''' the envelope itself.

@@ -45,9 +45,8 @@ Partial Public Class MapSeriesPropertyPage
             End If
 
             Dim t As Type
-            t = Type.GetTypeFromProgID("esriFramework.AppRef")
             Dim obj1 As Object
-            obj1 = System.Activator.CreateInstance(t)
+            obj1 = CreateObject("esriFramework.AppRef")
             Dim pApp As IApplication
             pApp = CType(obj1, IApplication)
             Dim pUID As ESRI.ArcGIS.esriSystem.IUID

@@ -609,7 +609,7 @@ Partial Public Class MapSeriesPropertyPage
         Dim pVBA As IVbaApplication
         Dim sCode As String
 
-        aAppRef = System.Activator.CreateInstance(System.Type.GetTypeFromProgID("esriFramework.AppRef"))
+        aAppRef = CreateObject("esriFramework.AppRef")
         pAppRef = CType(aAppRef, IApplication)
         pVBA = pAppRef
 
