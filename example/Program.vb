@@ -1,10 +1,14 @@
 ' The start: a short host that does ArcMap's part. It makes the running application and its
 ' document from the shapefiles named on the command line (the first is the index layer), attaches
-' series settings to the map frame, loads the series and prints its pages.
+' series settings to the map frame, loads the series, prints its pages, then draws every page and
+' prints what the drawing produced.
 Imports ESRI.ArcGIS.ArcMapUI
 Imports ESRI.ArcGIS.Carto
 Imports ESRI.ArcGIS.Framework
+Imports ESRI.ArcGIS.Display
+Imports ESRI.ArcGIS.esriSystem
 Imports ESRI.ArcGIS.Geodatabase
+Imports ESRI.ArcGIS.Geometry
 Imports GarleRen
 
 Module Program
@@ -32,6 +36,52 @@ Module Program
             settings.SetProperty("SetPageName", True)
             settings.SetProperty("PageNameFieldName", "NAME")
         End If
+        settings.SetProperty("Version", 8)
+        settings.SetProperty("ExtentType", 0)
+        settings.SetProperty("MarginDistance", 10.0)
+        settings.SetProperty("Rounding", 500.0)
+        settings.SetProperty("ClipFrame", True)
+        settings.SetProperty("Mask", True)
+        settings.SetProperty("MaskTransparency", CShort(40))
+        For Each key In {"ScaleMinimum", "ScaleMaximum"}
+            settings.SetProperty(key, 0.0)
+        Next
+        settings.SetProperty("CoordianteSystemField", "<None>")
+        For Each key In {"CoordianteSystemPath", "CoordianteSystemExtension"}
+            settings.SetProperty(key, "")
+        Next
+        Dim queryLayers As IPropertySet = New PropertySet, queryStatus As IPropertySet = New PropertySet, queries As IPropertySet = New PropertySet
+        settings.SetProperty("DefinitionQueryLayers", queryLayers)
+        settings.SetProperty("DefinitionQueryStatus", queryStatus)
+        settings.SetProperty("DefinitionQueryProperties", queries)
+        If indexLayer.FeatureClass.FindField("GRID") >= 0 Then
+            settings.SetProperty("SetReferenceGrid", True)
+            settings.SetProperty("GridFieldName", "GRID")
+            For Each gridName In {"GridA", "GridB"}
+                frame.AddMapGrid(New IndexGrid With {.Name = gridName})
+            Next
+        End If
+        If indexLayer.FeatureClass.FindField("ROTATION") >= 0 Then
+            settings.SetProperty("RotatePages", True)
+            settings.SetProperty("RotateFieldName", "ROTATION")
+        End If
+        ' Each other layer with a ZONE field shows only the features of the page's zone.
+        For i = 1 To map.LayerCount - 1
+            Dim layer = CType(map.Layer(i), IFeatureLayer)
+            If layer.FeatureClass.FindField("ZONE") >= 0 AndAlso indexLayer.FeatureClass.FindField("ZONE") >= 0 Then
+                Dim query As IPropertySet = New PropertySet
+                Dim pairs = {"LayerName", layer.Name, "FirstQueryLayerExpression", "ZONE", "FirstQueryIndexLayerExpression", "ZONE", "FirstQueryExpressionOperator", "=",
+                             "SecondQueryLayerExpression", "<None>", "SecondQueryIndexLayerExpression", "<None>", "SecondQueryExpressionOperator", "=", "TwoQueryAndOr", "AND", "AdditionalExpression", ""}
+                For k = 0 To pairs.Length - 1 Step 2
+                    query.SetProperty(pairs(k), pairs(k + 1))
+                Next
+                query.SetProperty("RefreshAdvancedLegendLabel", False)
+                query.SetProperty("ApplyToAllLayersWithSameName", False)
+                queryLayers.SetProperty(layer.Name, layer.Name)
+                queryStatus.SetProperty(layer.Name, True)
+                queries.SetProperty(layer.Name, query)
+            End If
+        Next
         manager.AddSeriesProperties(frame, settings)
         Console.WriteLine("Series frame: " & manager.IsMapSeriesFrame(frame) & ", can draw pages: " & manager.CanDrawPages(frame) & ", page names: " & manager.HasPageNames(frame))
 
@@ -39,6 +89,36 @@ Module Program
         Console.WriteLine("Pages: " & manager.PageCount)
         For page = 1 To CInt(manager.PageCount)
             Console.WriteLine("Page " & page & ": " & CStr(manager.PageName(page)) & " (OID " & manager.GetPageFeature(page).OID & ")")
+        Next
+
+        For page = 1 To CInt(manager.PageCount)
+            manager.SetMapToPageNumber(page)
+            map.Refresh()
+            Dim ext = map.Extent
+            Console.WriteLine("Page " & page & " drawn:")
+            Console.WriteLine(String.Format("  extent {0:F0} {1:F0} {2:F0} {3:F0}, scale {4:F0}, rotation {5}", ext.XMin, ext.YMin, ext.XMax, ext.YMax, map.MapScale, map.ScreenDisplay.DisplayTransformation.Rotation))
+            Console.WriteLine("  spatial reference " & If(map.SpatialReference Is Nothing, "(none)", map.SpatialReference.Name) & ", reference scale " & map.ReferenceScale)
+            For i = 0 To frame.MapGridCount - 1
+                If frame.MapGrid(i).Visible Then Console.WriteLine("  visible grid " & frame.MapGrid(i).Name)
+            Next
+            If map.ClipGeometry IsNot Nothing Then
+                Dim clip = map.ClipGeometry.Envelope
+                Console.WriteLine(String.Format("  clip {0:F0} {1:F0} {2:F0} {3:F0} ({4})", clip.XMin, clip.YMin, clip.XMax, clip.YMax, map.ClipType))
+            End If
+            For i = 0 To map.LayerCount - 1
+                Dim layer = TryCast(map.Layer(i), IFeatureLayerDefinition)
+                If layer IsNot Nothing AndAlso map.Layer(i) IsNot indexLayer Then Console.WriteLine("  layer " & map.Layer(i).Name & " definition: " & layer.DefinitionExpression)
+            Next
+            For i = 0 To map.LayerCount - 1
+                Dim mask = TryCast(map.Layer(i), IMaskLayer)
+                If mask IsNot Nothing Then Console.WriteLine(String.Format("  mask layer: transparency {0}, area {1:F0}", mask.Transparency, CType(mask.Shape, IArea).Area))
+            Next
+            Dim maskGraphics = map.Elements.Where(Function(e) CType(e, IElementProperties).Name = "GARLERENMASKPOLYGON").Count()
+            If maskGraphics > 0 Then Console.WriteLine("  mask graphics: " & maskGraphics)
+            For Each drawn In CType(map.ScreenDisplay, RecordingDisplay).Record
+                Dim filter = TryCast(drawn.Filter, ITransparencyDisplayFilter)
+                Console.WriteLine(String.Format("  drawn on the display: polygon of area {0:F0}, {1}, filter level {2}", CType(drawn.Geometry, IArea).Area, drawn.Symbol.GetType().Name, If(filter Is Nothing, "none", CStr(filter.Transparency))))
+            Next
         Next
         Return 0
     End Function

@@ -33,7 +33,7 @@ Imports ESRI.ArcGIS.Carto
             'Set flags and properties defined in this class
             m_bVisible = True
             ' The level is stored as 0–100, while the display filter works on 0–255. The filter's
-            ' own level is only set in the ILayerEffects.Transparency setter, not here.
+            ' own level is only set in the Transparency setters, not here.
             m_iTransparency = 50
             m_iScale = 200
             Dim pGrayColor As IGrayColor = New GrayColor
@@ -328,7 +328,9 @@ Imports ESRI.ArcGIS.Carto
             IMaskLayer_Transparency = m_iTransparency
         End Get
         Set(ByVal value As Short)
-
+            ' Stored as the ILayerEffects.Transparency setter stores it, filter level included.
+            m_iTransparency = value
+            m_pDisplayFilter.Transparency = 255 - m_iTransparency * 255 / (100)
         End Set
     End Property
 #End Region

@@ -45,12 +45,33 @@ Public Class TestHost
         Dim settings = Manager.MakeSeriesProperties()
         settings.SetProperty("IndexLayerName", "Index")
         settings.SetProperty("CanDrawPages", True)
+        For Each key In {"ScaleMinimum", "ScaleMaximum"}
+            settings.SetProperty(key, 0.0)
+        Next
+        settings.SetProperty("CoordianteSystemField", "<None>")
+        settings.SetProperty("CoordianteSystemPath", "")
+        settings.SetProperty("CoordianteSystemExtension", ".prj")
+        For Each key In {"DefinitionQueryLayers", "DefinitionQueryStatus", "DefinitionQueryProperties"}
+            settings.SetProperty(key, New PropertySet)
+        Next
         For i = 0 To changes.Length - 1 Step 2
             settings.SetProperty(CStr(changes(i)), changes(i + 1))
         Next
         Manager.AddSeriesProperties(Frame, settings)
         Return settings
     End Function
+
+    ''' <summary>Loads the series with the given settings changed and draws one page.</summary>
+    Public Sub Draw(ByVal page As Integer, ParamArray changes As Object())
+        Attach(changes)
+        NUnit.Framework.Assert.That(ClosingDialogs(Sub() Manager.SetMapFrame(Frame)), NUnit.Framework.Is.Empty)
+        Turn(page)
+    End Sub
+
+    ''' <summary>Draws another page; an error dialog fails the test instead of waiting.</summary>
+    Public Sub Turn(ByVal page As Integer)
+        NUnit.Framework.Assert.That(ClosingDialogs(Sub() Manager.SetMapToPageNumber(page)), NUnit.Framework.Is.Empty)
+    End Sub
 
     ''' <summary>The OIDs of the pages in page order.</summary>
     Public Function PageOids() As Integer()
