@@ -1,7 +1,7 @@
 ' The start: a short host that does ArcMap's part. It makes the running application and its
 ' document from the shapefiles named on the command line (the first is the index layer), attaches
 ' series settings to the map frame, loads the series, prints its pages, then draws every page and
-' prints what the drawing produced.
+' prints what the drawing produced, adjacent page labels included.
 Imports ESRI.ArcGIS.ArcMapUI
 Imports ESRI.ArcGIS.Carto
 Imports ESRI.ArcGIS.Framework
@@ -119,7 +119,21 @@ Module Program
                 Dim filter = TryCast(drawn.Filter, ITransparencyDisplayFilter)
                 Console.WriteLine(String.Format("  drawn on the display: polygon of area {0:F0}, {1}, filter level {2}", CType(drawn.Geometry, IArea).Area, drawn.Symbol.GetType().Name, If(filter Is Nothing, "none", CStr(filter.Transparency))))
             Next
+            For Each key In {"AdjacentAll", "AdjacentTopAll", "AdjacentTopBest", "AdjacentBottomAll", "AdjacentBottomBest", "AdjacentLeftAll", "AdjacentLeftBest",
+                             "AdjacentRightAll", "AdjacentRightBest", "AdjacentTopLeft", "AdjacentTopRight", "AdjacentBottomLeft", "AdjacentBottomRight"}
+                Console.WriteLine("  " & key & ": " & CStr(settings.GetProperty(key)))
+            Next
+            For Each label In AdjacentLabels(doc)
+                Dim at = CType(label.Geometry, IPoint)
+                Console.WriteLine(String.Format("  label {0} ""{1}"" at {2:F2}, {3:F2}, angle {4:F0}", label.Name, label.Text, at.X, at.Y, label.Symbol.Angle))
+            Next
         Next
+        manager.RemoveAdjacentLabels()
+        Console.WriteLine("Labels left after RemoveAdjacentLabels: " & AdjacentLabels(doc).Count())
         Return 0
+    End Function
+
+    Private Function AdjacentLabels(ByVal doc As MxDocument) As IEnumerable(Of TextElement)
+        Return CType(doc.PageLayout, PageLayout).Elements.OfType(Of TextElement)().Where(Function(e) e.Name.Contains("_MLCADJACENTPAGELISTING"))
     End Function
 End Module

@@ -456,8 +456,8 @@ Partial Public Class GarleRenManager
         pPropSet = pElemProps.CustomProperty
 
         ' Series settings are held in the frame's custom property, as a property set nested under
-        ' "SelriNexProperties".
-        pPropSet2 = pPropSet.GetProperty("SelriNexProperties")
+        ' "MapLogicProperties".
+        pPropSet2 = pPropSet.GetProperty("MapLogicProperties")
         MapSeriesProperties = pPropSet2.GetProperty("MapSeriesProperties")
 
         ' Only corner labels on the top or bottom edge write their text into the frame's series
@@ -476,7 +476,7 @@ Partial Public Class GarleRenManager
                     MapSeriesProperties.SetProperty("AdjacentBottomLeft", sText)
                     bl = General_Functions.SetSeriesProperties(m_pMapFrame, MapSeriesProperties)
                 ElseIf bBottomRightAdjacent = True Then
-                    MapSeriesProperties.SetProperty("AdjacentBottomLeft", sText)
+                    MapSeriesProperties.SetProperty("AdjacentBottomRight", sText)
                     bl = General_Functions.SetSeriesProperties(m_pMapFrame, MapSeriesProperties)
                 End If
         End Select

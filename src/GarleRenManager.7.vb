@@ -352,8 +352,8 @@ Partial Public Class GarleRenManager
 
         Do While Not (pElementProps Is Nothing)
             ' The element name is prefixed with the map name, so only this data frame's
-            ' listings are removed.
-            If pElementProps.Name = pMap.Name & "_MLCADJACENTPAGELISTING" Then
+            ' listings are removed: the four side names LabelNeighbors gives, and the plain one.
+            If pElementProps.Name = pMap.Name & "_MLCADJACENTPAGELISTING_TOP" Or pElementProps.Name = pMap.Name & "_MLCADJACENTPAGELISTING_BOTTOM" Or pElementProps.Name = pMap.Name & "_MLCADJACENTPAGELISTING_LEFT" Or pElementProps.Name = pMap.Name & "_MLCADJACENTPAGELISTING_RIGHT" Or pElementProps.Name = pMap.Name & "_MLCADJACENTPAGELISTING" Then
                 pCollection.Add(pElementProps)
             End If
             pElementProps = pGraphicsCont.Next()

@@ -66,7 +66,16 @@ Namespace ESRI.ArcGIS.Carto
         Inherits ElementBase
         Implements ITextElement
         Public Property Text As String = "" Implements ITextElement.Text
-        Public Property Symbol As ITextSymbol = New TextSymbol() Implements ITextElement.Symbol
+        Private m_symbol As ITextSymbol = New TextSymbol()
+        ''' <summary>The element keeps its own copy of the symbol it is given.</summary>
+        Public Property Symbol As ITextSymbol Implements ITextElement.Symbol
+            Get
+                Return m_symbol
+            End Get
+            Set(value As ITextSymbol)
+                m_symbol = CType(ObjectCopy.DeepCopy(value), ITextSymbol)
+            End Set
+        End Property
         ''' <summary>Rotating a text element turns its point and its symbol's angle (in degrees).</summary>
         Public Overrides Sub Rotate(ByVal Origin As IPoint, ByVal rotationAngle As Double)
             MyBase.Rotate(Origin, rotationAngle)
@@ -80,7 +89,16 @@ Namespace ESRI.ArcGIS.Carto
     Public Class PolygonElement
         Inherits ElementBase
         Implements IFillShapeElement
-        Public Property Symbol As IFillSymbol = New SimpleFillSymbol() Implements IFillShapeElement.Symbol
+        Private m_symbol As IFillSymbol = New SimpleFillSymbol()
+        ''' <summary>The element keeps its own copy of the symbol it is given.</summary>
+        Public Property Symbol As IFillSymbol Implements IFillShapeElement.Symbol
+            Get
+                Return m_symbol
+            End Get
+            Set(value As IFillSymbol)
+                m_symbol = CType(ObjectCopy.DeepCopy(value), IFillSymbol)
+            End Set
+        End Property
     End Class
 
     Public Interface IMapGrid
