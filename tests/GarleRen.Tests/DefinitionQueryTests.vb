@@ -8,7 +8,7 @@ Imports ESRI.ArcGIS.Geometry
 <TestFixture>
 Public Class DefinitionQueryTests
     ''' <summary>A polygon layer with ZONE (text) and NUM (integer) fields, on top of the map.</summary>
-    Private Shared Function AddLayer(ByVal host As TestHost, ByVal name As String) As FeatureLayer
+    Friend Shared Function AddLayer(ByVal host As TestHost, ByVal name As String) As FeatureLayer
         Dim fc As New FeatureClass(name, esriGeometryType.esriGeometryPolygon)
         fc.AddField("ZONE", esriFieldType.esriFieldTypeString)
         fc.AddField("NUM", esriFieldType.esriFieldTypeInteger)
@@ -21,15 +21,7 @@ Public Class DefinitionQueryTests
 
     ''' <summary>Loads the series with one definition query on layerName and draws page 1.</summary>
     Private Shared Sub DrawWithQuery(ByVal host As TestHost, ByVal layerName As String, ByVal enabled As Boolean, ParamArray changes As Object())
-        Dim query As IPropertySet = New PropertySet
-        Dim pairs As Object() = {"LayerName", layerName, "FirstQueryLayerExpression", "<None>", "FirstQueryIndexLayerExpression", "<None>", "FirstQueryExpressionOperator", "=",
-                                 "SecondQueryLayerExpression", "<None>", "SecondQueryIndexLayerExpression", "<None>", "SecondQueryExpressionOperator", "=",
-                                 "TwoQueryAndOr", "AND", "AdditionalExpression", "", "RefreshAdvancedLegendLabel", False, "ApplyToAllLayersWithSameName", False}
-        For Each list In {pairs, changes}
-            For i = 0 To list.Length - 1 Step 2
-                query.SetProperty(CStr(list(i)), list(i + 1))
-            Next
-        Next
+        Dim query = TestHost.QueryProperties(layerName, changes)
         Dim layers As IPropertySet = New PropertySet, status As IPropertySet = New PropertySet, queries As IPropertySet = New PropertySet
         layers.SetProperty(layerName, layerName)
         status.SetProperty(layerName, enabled)

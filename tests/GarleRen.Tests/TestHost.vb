@@ -73,22 +73,40 @@ Public Class TestHost
         NUnit.Framework.Assert.That(ClosingDialogs(Sub() Manager.SetMapToPageNumber(page)), NUnit.Framework.Is.Empty)
     End Sub
 
+    ''' <summary>Definition query properties for a layer, as a new query has them, with changes.</summary>
+    Public Shared Function QueryProperties(ByVal layerName As String, ParamArray changes As Object()) As IPropertySet
+        Dim query As IPropertySet = New PropertySet
+        Dim pairs As Object() = {"LayerName", layerName, "FirstQueryLayerExpression", "<None>", "FirstQueryIndexLayerExpression", "<None>", "FirstQueryExpressionOperator", "=",
+                                 "SecondQueryLayerExpression", "<None>", "SecondQueryIndexLayerExpression", "<None>", "SecondQueryExpressionOperator", "=",
+                                 "TwoQueryAndOr", "AND", "AdditionalExpression", "", "RefreshAdvancedLegendLabel", False, "ApplyToAllLayersWithSameName", False, "Version", 1}
+        For Each list In {pairs, changes}
+            For i = 0 To list.Length - 1 Step 2
+                query.SetProperty(CStr(list(i)), list(i + 1))
+            Next
+        Next
+        Return query
+    End Function
+
     ''' <summary>The OIDs of the pages in page order.</summary>
     Public Function PageOids() As Integer()
         Return Enumerable.Range(1, CInt(Manager.PageCount)).Select(Function(p) Manager.GetPageFeature(p).OID).ToArray()
     End Function
 
-    ''' <summary>Runs an action that opens modal dialogs and closes each one as it appears,
-    ''' returning the text shown in each.</summary>
+    ''' <summary>Runs an action that opens modal dialogs and closes each one as it appears (or
+    ''' hands a dialog that is no message box to onOpen), returning the text shown in each.</summary>
     Public Shared Function ClosingDialogs(ByVal action As Action, Optional ByVal onOpen As Action(Of Form) = Nothing) As List(Of String)
         Dim seen As New List(Of String)
+        Dim handled As New HashSet(Of Form)
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick, Sub()
-                                   For Each f As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().ToList()
-                                       If Not f.Visible OrElse Not f.Modal Then Continue For
+                                   Dim open = System.Windows.Forms.Application.OpenForms.Cast(Of Form)().ToList()
+                                   For Each f As Form In open
                                        Dim field = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+                                       ' A dialog whose Load shows message boxes is handed on only once they are closed.
+                                       If field Is Nothing AndAlso open.Any(Function(o) o IsNot f AndAlso o.Visible AndAlso Not handled.Contains(o)) Then Continue For
+                                       If Not f.Visible OrElse Not f.Modal OrElse Not handled.Add(f) Then Continue For
                                        seen.Add(If(field Is Nothing, f.Text, CStr(field.GetValue(f))))
-                                       If onOpen IsNot Nothing Then onOpen(f) Else f.Close()
+                                       If onOpen IsNot Nothing AndAlso field Is Nothing Then f.BeginInvoke(onOpen, f) Else f.Close()
                                    Next
                                End Sub
         timer.Start()
