@@ -1,8 +1,11 @@
 ' The start: a short host that does ArcMap's part. It makes the running application and its
 ' document from the shapefiles named on the command line (the first is the index layer), attaches
-' series settings to the map frame, loads the series, prints its pages, then draws every page and
+' series settings to the map frame, shows the frame's property sheet (the pages registered in the
+' element property page category), then loads the series, prints its pages, draws every page and
 ' prints what the drawing produced, adjacent page labels included.
 Imports ESRI.ArcGIS.ArcMapUI
+Imports System.Windows.Forms
+Imports ESRI.ArcGIS.ADF.CATIDs
 Imports ESRI.ArcGIS.Carto
 Imports ESRI.ArcGIS.Framework
 Imports ESRI.ArcGIS.Display
@@ -18,6 +21,7 @@ Module Program
             Return 2
         End If
         Dim doc As New MxDocument()
+        CType(doc.CommandBars, ESRI.ArcGIS.Framework.CommandBars).Commands("FENDEVEXLayoutsCmds.RefreshTOC") = New CommandItem
         Dim map As New Map With {.Name = "Layers"}
         Dim frame = doc.AddMap(map, 1, 1, 7.5, 10)
         For i = args.Length - 1 To 0 Step -1
@@ -25,7 +29,7 @@ Module Program
             map.AddLayer(New FeatureLayer With {.Name = fc.AliasName, .FeatureClass = fc})
             If i = 0 Then map.SpatialReference = fc.SpatialReference
         Next
-        AppRef.Running = New Application(doc)
+        AppRef.Running = New ESRI.ArcGIS.Framework.Application(doc)
 
         Dim manager As New GarleRenManager()
         Dim settings = manager.MakeSeriesProperties()
@@ -84,6 +88,9 @@ Module Program
         Next
         manager.AddSeriesProperties(frame, settings)
         Console.WriteLine("Series frame: " & manager.IsMapSeriesFrame(frame) & ", can draw pages: " & manager.CanDrawPages(frame) & ", page names: " & manager.HasPageNames(frame))
+        ShowPropertySheet(frame)
+        settings = CType(CType(CType(frame, IElementProperties).CustomProperty, IPropertySet).GetProperty("MapLogicProperties"), IPropertySet).GetProperty("MapSeriesProperties")
+        Console.WriteLine("Settings version after the property sheet: " & CStr(settings.GetProperty("Version")))
 
         manager.SetMapFrame(frame)
         Console.WriteLine("Pages: " & manager.PageCount)
@@ -132,6 +139,45 @@ Module Program
         Console.WriteLine("Labels left after RemoveAdjacentLabels: " & AdjacentLabels(doc).Count())
         Return 0
     End Function
+
+    ''' <summary>The host's property sheet for the frame: each page registered in the element property
+    ''' page category that applies to it, in a dialog with OK, Cancel and Apply.</summary>
+    Private Sub ShowPropertySheet(ByVal frame As IMapFrame)
+        MapSeriesPropertyPage.RegisterFunction(GetType(MapSeriesPropertyPage))
+        Dim objects As ISet = New ESRI.ArcGIS.esriSystem.Set
+        objects.Add(frame)
+        For Each key In ElementPropertyPages.Keys
+            Dim id As New Guid(key.Substring(key.IndexOf("{"c) + 1, 36))
+            Dim pageType = GetType(MapSeriesPropertyPage).Assembly.GetTypes().FirstOrDefault(Function(t) t.GUID = id AndAlso GetType(IComPropertyPage).IsAssignableFrom(t))
+            If pageType Is Nothing Then Continue For
+            Dim page = CType(Activator.CreateInstance(pageType), IComPropertyPage)
+            If Not page.Applies(objects) Then Continue For
+            page.SetObjects(objects)
+            page.PageSite = New ComPropertyPageSite
+            page.Activate()
+            Dim view = CType(page, Control)
+            Using sheet As New Form With {.Text = page.Title & " Properties", .ClientSize = New Drawing.Size(page.Width + 16, page.Height + 52), .FormBorderStyle = FormBorderStyle.FixedDialog}
+                view.Location = New Drawing.Point(8, 8)
+                Dim ok As New Button With {.Text = "OK", .Location = New Drawing.Point(page.Width - 232, page.Height + 18)}
+                Dim cancel As New Button With {.Text = "Cancel", .Location = New Drawing.Point(page.Width - 152, page.Height + 18)}
+                Dim apply As New Button With {.Text = "Apply", .Location = New Drawing.Point(page.Width - 72, page.Height + 18)}
+                AddHandler ok.Click, Sub()
+                                         page.Apply()
+                                         sheet.DialogResult = DialogResult.OK
+                                     End Sub
+                AddHandler cancel.Click, Sub()
+                                             page.Cancel()
+                                             sheet.DialogResult = DialogResult.Cancel
+                                         End Sub
+                AddHandler apply.Click, Sub() page.Apply()
+                sheet.Controls.AddRange({view, ok, cancel, apply})
+                sheet.AcceptButton = ok
+                sheet.CancelButton = cancel
+                Console.WriteLine("Property sheet closed with " & sheet.ShowDialog().ToString())
+            End Using
+            page.Deactivate()
+        Next
+    End Sub
 
     Private Function AdjacentLabels(ByVal doc As MxDocument) As IEnumerable(Of TextElement)
         Return CType(doc.PageLayout, PageLayout).Elements.OfType(Of TextElement)().Where(Function(e) e.Name.Contains("_MLCADJACENTPAGELISTING"))

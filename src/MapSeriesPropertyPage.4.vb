@@ -15,8 +15,6 @@ Imports ESRI.ArcGIS.Display
 
 Imports ESRI.ArcGIS.Carto
 
-<ComClass("E617E74C-0A0A-4024-8C6B-0F56AB0AEF27", "8E2F0203-D627-4A1E-9E8B-B0AA45DB4BF5", "342C5615-683C-4471-BC1F-8FAE717B87AD"), _
-    ProgId("GarleRenFrame.MapSeriesPropertyPage")> _
     Partial Public Class MapSeriesPropertyPage
     Inherits System.Windows.Forms.UserControl
     Implements IComPropertyPage
@@ -98,7 +96,7 @@ Imports ESRI.ArcGIS.Carto
     Public WithEvents txtMinimumScale As System.Windows.Forms.TextBox
     Public WithEvents Label35 As System.Windows.Forms.Label
 
-    Private m_pageSite As IPropertyPageSite
+    Private m_pageSite As IComPropertyPageSite
     Private m_dirtyFlag As Boolean = False
     Private m_pageTitle As String
     Private m_bInitializing As Boolean = True

@@ -13,8 +13,6 @@ Imports stdole
 
 #End Region
 
-<ComClass("E617E74C-0A0A-4024-8C6B-0F56AB0AEF27", "8E2F0203-D627-4A1E-9E8B-B0AA45DB4BF5", "342C5615-683C-4471-BC1F-8FAE717B87AD"), _
-ProgId("GarleRenFrame.MapSeriesPropertyPage")> _
 Partial Public Class MapSeriesPropertyPage
     Inherits System.Windows.Forms.UserControl
     Implements ESRI.ArcGIS.Framework.IComPropertyPage
@@ -238,7 +236,7 @@ Partial Public Class MapSeriesPropertyPage
         ExistsInComboBoxList = bReturn
     End Function
 
-    Private Sub chkAdjacentAutomaticRotation_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkAdjacentAutomaticRotation_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkAdjacentAutomaticRotation.CheckStateChanged
         ' While m_bInitializing is set, control changes made during loading must not write back
         ' through UpdateProperties.
         If m_bInitializing Then Exit Sub
@@ -259,52 +257,52 @@ Partial Public Class MapSeriesPropertyPage
 
     End Sub
 
-    Private Sub chkClipFrame_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkClipFrame_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkClipFrame.CheckStateChanged
         If m_bInitializing Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub chkExpandMask_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkExpandMask_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkExpandMask.CheckStateChanged
         If m_bInitializing Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub chkLabelBottom_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkLabelBottom_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkLabelBottom.CheckStateChanged
         If m_bInitializing Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub ChkLabelLeft_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub ChkLabelLeft_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ChkLabelLeft.CheckStateChanged
         If m_bInitializing Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub ChkLabelRight_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub ChkLabelRight_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ChkLabelRight.CheckStateChanged
         If m_bInitializing Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub chkLabelTop_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkLabelTop_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkLabelTop.CheckStateChanged
         If m_bInitializing Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub chkListAllAdjacent_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkListAllAdjacent_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkListAllAdjacent.CheckStateChanged
         If m_bInitializing Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub chkLabelAdjacent_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkLabelAdjacent_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkLabelAdjacent.CheckStateChanged
         If m_bInitializing Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub chkMask_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkMask_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkMask.CheckStateChanged
         If m_bInitializing Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub chkPageName_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkPageName_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkPageName.CheckStateChanged
         If m_bInitializing Then Exit Sub
         UpdateProperties()
         ' This toggles the combo by check state only. PopulateFieldCombos enables the combo by
@@ -316,7 +314,7 @@ Partial Public Class MapSeriesPropertyPage
         End If
     End Sub
 
-    Private Sub chkReferenceGrid_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkReferenceGrid_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkReferenceGrid.CheckStateChanged
         If m_bInitializing Then Exit Sub
         UpdateProperties()
         If chkReferenceGrid.CheckState = System.Windows.Forms.CheckState.Checked Then
@@ -326,7 +324,7 @@ Partial Public Class MapSeriesPropertyPage
         End If
     End Sub
 
-    Private Sub chkReferenceScale_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkReferenceScale_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkReferenceScale.CheckStateChanged
         If m_bInitializing Then Exit Sub
         UpdateProperties()
         If chkReferenceScale.CheckState = System.Windows.Forms.CheckState.Checked Then
@@ -336,22 +334,22 @@ Partial Public Class MapSeriesPropertyPage
         End If
     End Sub
 
-    Private Sub chkReverseMask_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkReverseMask_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkReverseMask.CheckStateChanged
         If m_bInitializing Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub chkReverseSort_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkReverseSort_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkReverseSort.CheckStateChanged
         If m_bInitializing Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub chkRotateAdjacentCorners_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkRotateAdjacentCorners_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkRotateAdjacentCorners.CheckStateChanged
         If m_bInitializing Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub chkRotatePages_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkRotatePages_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkRotatePages.CheckStateChanged
         If m_bInitializing Then Exit Sub
         UpdateProperties()
         If chkRotatePages.CheckState = System.Windows.Forms.CheckState.Checked Then
@@ -361,17 +359,17 @@ Partial Public Class MapSeriesPropertyPage
         End If
     End Sub
 
-    Private Sub chkRunMacroAfter_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkRunMacroAfter_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkRunMacroAfter.CheckStateChanged
         If m_bInitializing Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub chkRunMacroBefore_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkRunMacroBefore_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkRunMacroBefore.CheckStateChanged
         If m_bInitializing Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub chkSortIndex_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkSortIndex_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkSortIndex.CheckStateChanged
         If m_bInitializing Then Exit Sub
         UpdateProperties()
         If chkSortIndex.CheckState = System.Windows.Forms.CheckState.Checked Then
@@ -388,7 +386,7 @@ Partial Public Class MapSeriesPropertyPage
     ''' options are locked, top is forced and its preview is shown. UpdateProperties runs after
     ''' these control changes, unlike most handlers.
     ''' </summary>
-    Private Sub chkUniformAdjacentSymbol_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkUniformAdjacentSymbol_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkUniformAdjacentSymbol.CheckStateChanged
 
         If m_bInitializing Then Exit Sub
 
@@ -410,12 +408,12 @@ Partial Public Class MapSeriesPropertyPage
 
     End Sub
 
-    Private Sub cmbGridField_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmbGridField_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbGridField.SelectedIndexChanged
         If m_bInitializing Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub cmbIndexField_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmbIndexField_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbIndexField.SelectedIndexChanged
         If m_bInitializing Then Exit Sub
         UpdateProperties()
     End Sub
@@ -424,7 +422,7 @@ Partial Public Class MapSeriesPropertyPage
     ''' The field names below are reset before PopulateFieldCombos runs. Its existence checks then
     ''' don't report fields that belonged to the previously selected layer.
     ''' </summary>
-    Private Sub cmbIndexLayer_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmbIndexLayer_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbIndexLayer.SelectedIndexChanged
         If m_bInitializing Then Exit Sub
         m_sIndexLayerName = cmbIndexLayer.Text
         If m_sIndexLayerName <> "<None>" Then
@@ -451,27 +449,27 @@ Partial Public Class MapSeriesPropertyPage
         UpdateProperties()
     End Sub
 
-    Private Sub cmbMarginType_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmbMarginType_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbMarginType.SelectedIndexChanged
         If m_bInitializing Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub cmbPageNameField_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmbPageNameField_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbPageNameField.SelectedIndexChanged
         If m_bInitializing Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub cmbReferenceScaleField_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmbReferenceScaleField_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbReferenceScaleField.SelectedIndexChanged
         If m_bInitializing Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub cmbRotateField_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmbRotateField_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbRotateField.SelectedIndexChanged
         If m_bInitializing Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub cmbScaleField_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmbScaleField_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbScaleField.SelectedIndexChanged
         If m_bInitializing Then Exit Sub
         UpdateProperties()
     End Sub
@@ -481,7 +479,7 @@ Partial Public Class MapSeriesPropertyPage
     ''' values; each description is stored under its token as the Collection key, so a token may
     ''' appear only once.
     ''' </summary>
-    Private Sub cmdAdjacentText_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdAdjacentText_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdAdjacentText.Click
 
         m_pExpressionBuilder = New FENDEVEXExpressions.FENDEVEXExpressionEvaluator
         Dim pIDisplayTable As IDisplayTable
@@ -520,7 +518,7 @@ Partial Public Class MapSeriesPropertyPage
     ''' m_pTextSymTop is Nothing, even when the bottom, left or right side is the one selected. The
     ''' chosen symbol replaces the stored one only if the selector returns True.
     ''' </summary>
-    Private Sub cmdLabelProps_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdLabelProps_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdLabelProps.Click
 
         Dim pSelector As ISymbolSelector
 
@@ -602,7 +600,7 @@ Partial Public Class MapSeriesPropertyPage
     ''' application this code runs in, and the implicit cast to IVbaApplication relies on late
     ''' binding.
     ''' </summary>
-    Private Sub cmdSampleMacro_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdSampleMacro_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSampleMacro.Click
 
         Dim aAppRef As Object
         Dim pAppRef As IApplication

@@ -13,7 +13,6 @@ Imports ESRI.ArcGIS.DisplayUI
 Imports ESRI.ArcGIS.esriSystem
 Imports ESRI.ArcGIS.Geodatabase
 Imports ESRI.ArcGIS.Geometry
-<ComClass("E617E74C-0A0A-4024-8C6B-0F56AB0AEF27", "8E2F0203-D627-4A1E-9E8B-B0AA45DB4BF5", "342C5615-683C-4471-BC1F-8FAE717B87AD"), ProgId("GarleRenFrame.MapSeriesPropertyPage")> _
 Partial Public Class MapSeriesPropertyPage
     Inherits System.Windows.Forms.UserControl
     Implements ESRI.ArcGIS.Framework.IComPropertyPage
@@ -22,7 +21,7 @@ Partial Public Class MapSeriesPropertyPage
     '****************************************************************
     '*New Data Frame Dialog Setup Code
     '****************************************************************
-    Private Sub cmdSymbolProps_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdSymbolProps_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSymbolProps.Click
         ' Opens the symbol selector over this page, parented by its window handle. The preview and
         ' stored properties change only if the user confirms a choice, and GetSymbolAt(0) is that
         ' choice.
@@ -46,7 +45,7 @@ Partial Public Class MapSeriesPropertyPage
     '****************************************************************
     'Dialog Control TextChanged Code
     '****************************************************************
-    Private Sub optAdjacentSymbolTop_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub optAdjacentSymbolTop_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optAdjacentSymbolTop.CheckedChanged
         'display top image
         If m_bInitializing = True Then Exit Sub
         ' The four side options only swap the preview between the four label symbols. They store
@@ -54,25 +53,25 @@ Partial Public Class MapSeriesPropertyPage
         picAdjacentSymbol.Image = General_Functions.ImageFromSymbol(m_pTextSymTop, picAdjacentSymbol.ClientRectangle.Width, picAdjacentSymbol.ClientRectangle.Height)
     End Sub
 
-    Private Sub optAdjacentSymbolBottom_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub optAdjacentSymbolBottom_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optAdjacentSymbolBottom.CheckedChanged
         'display bottom image
         If m_bInitializing = True Then Exit Sub
         picAdjacentSymbol.Image = General_Functions.ImageFromSymbol(m_pTextSymBottom, picAdjacentSymbol.ClientRectangle.Width, picAdjacentSymbol.ClientRectangle.Height)
     End Sub
 
-    Private Sub optAdjacentSymbolLeft_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub optAdjacentSymbolLeft_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optAdjacentSymbolLeft.CheckedChanged
         'display left image
         If m_bInitializing = True Then Exit Sub
         picAdjacentSymbol.Image = General_Functions.ImageFromSymbol(m_pTextSymLeft, picAdjacentSymbol.ClientRectangle.Width, picAdjacentSymbol.ClientRectangle.Height)
     End Sub
 
-    Private Sub optAdjacentSymbolRight_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub optAdjacentSymbolRight_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optAdjacentSymbolRight.CheckedChanged
         'display right image
         If m_bInitializing = True Then Exit Sub
         picAdjacentSymbol.Image = General_Functions.ImageFromSymbol(m_pTextSymRight, picAdjacentSymbol.ClientRectangle.Width, picAdjacentSymbol.ClientRectangle.Height)
     End Sub
 
-    Private Sub optExtentAutomatic_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub optExtentAutomatic_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optExtentAutomatic.CheckedChanged
         ' Every handler returns early while m_bInitializing is set. This keeps the loading of
         ' controls from stored values from writing those values straight back through
         ' UpdateProperties.
@@ -80,12 +79,12 @@ Partial Public Class MapSeriesPropertyPage
         UpdateProperties()
     End Sub
 
-    Private Sub optExtentFixed_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub optExtentFixed_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OptExtentFixed.CheckedChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub optExtentField_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub optExtentField_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optExtentField.CheckedChanged
 
         If m_bInitializing = True Then Exit Sub
 
@@ -100,22 +99,22 @@ Partial Public Class MapSeriesPropertyPage
         UpdateProperties()
     End Sub
 
-    Private Sub optMaskAsLayer_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub optMaskAsLayer_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optMaskAsLayer.CheckedChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub optMaskAsGraphic_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub optMaskAsGraphic_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optMaskAsGraphic.CheckedChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub picMaskSymbol_Click(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub picMaskSymbol_Click(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs) Handles picMaskSymbol.Click
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub txtMaskExpansion_KeyPress(ByVal sender As Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtMaskExpansion_KeyPress(ByVal sender As Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtMaskExpansion.KeyPress
 
         'make sure data is numeric, period or negative sign only
         Dim iAsc As Short = Asc(eventArgs.KeyChar)
@@ -143,147 +142,147 @@ Partial Public Class MapSeriesPropertyPage
 
     End Sub
 
-    Private Sub txtAdjacentDistanceBottom_TextChanged(ByVal Sender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtAdjacentDistanceBottom_TextChanged(ByVal Sender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtAdjacentDistanceBottom.TextChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub txtAdjacentDistanceTop_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtAdjacentDistanceTop_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtAdjacentDistanceTop.TextChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub txtAdjacentDistanceLeft_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtAdjacentDistanceLeft_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtAdjacentDistanceLeft.TextChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub txtAdjacentDistanceRight_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtAdjacentDistanceRight_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtAdjacentDistanceRight.TextChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub txtAdjacentText_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub txtAdjacentText_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles txtAdjacentText.MouseClick
         ' Clicking the text box opens the same dialog as the button, but only while the button is
         ' enabled. The button's enabled state therefore also governs the text box.
         If cmdAdjacentText.Enabled Then cmdAdjacentText_Click(cmdAdjacentText, New System.EventArgs)
     End Sub
 
-    Private Sub txtAdjacentText_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtAdjacentText_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtAdjacentText.TextChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub txtAfterDocument_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtAfterDocument_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtAfterDocument.TextChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub txtAfterMacro_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtAfterMacro_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtAfterMacro.TextChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub txtAfterModule_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtAfterModule_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtAfterModule.TextChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub txtBeforeDocument_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtBeforeDocument_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtBeforeDocument.TextChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub txtBeforeMacro_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtBeforeMacro_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtBeforeMacro.TextChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub txtBeforeModule_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtBeforeModule_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtBeforeModule.TextChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub txtDefaultPage_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtDefaultPage_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtDefaultPage.TextChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub txtFixedScale_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtFixedScale_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFixedScale.TextChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub txtMarginDistance_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtMarginDistance_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtMarginDistance.TextChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub txtMaskExpansion_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtMaskExpansion_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtMaskExpansion.TextChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub txtMaskTransparency_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtMaskTransparency_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtMaskTransparency.TextChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub txtStartPage_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtStartPage_TextChanged(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtStartPage.TextChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub txtAdjacentRotationTop_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtAdjacentRotationTop_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtAdjacentRotationTop.ValueChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub txtAdjacentRotationBottom_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtAdjacentRotationBottom_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtAdjacentRotationBottom.ValueChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub txtAdjacentRotationLeft_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtAdjacentRotationLeft_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtAdjacentRotationLeft.ValueChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub txtAdjacentRotationRight_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtAdjacentRotationRight_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtAdjacentRotationRight.ValueChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub txtRounding_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtRounding_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtRounding.TextChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub picAdjacentSymbol_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub picAdjacentSymbol_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picAdjacentSymbol.MouseClick
         ' The preview image acts as a shortcut to the label properties button and respects its
         ' enabled state.
         If cmdLabelProps.Enabled Then cmdLabelProps_Click(cmdLabelProps, New System.EventArgs)
     End Sub
 
-    Private Sub picMaskSymbol_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub picMaskSymbol_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picMaskSymbol.MouseClick
         ' The preview image acts as a shortcut to the symbol button and respects its enabled
         ' state.
         If cmdSymbolProps.Enabled Then cmdSymbolProps_Click(cmdSymbolProps, New System.EventArgs)
     End Sub
 
-    Private Sub chkExpandNeighborSearch_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub chkExpandNeighborSearch_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkExpandNeighborSearch.CheckStateChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub txtNeighborSearchExpansion_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtNeighborSearchExpansion_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtNeighborSearchExpansion.TextChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
 #End Region
 
-    Private Sub chkMacroTypeVBA_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub chkMacroTypeVBA_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkMacroTypeVBA.CheckStateChanged
             ' Display text appropriate for the type of event macro in use
 
             If m_bInitializing = True Then Exit Sub
@@ -331,7 +330,7 @@ Partial Public Class MapSeriesPropertyPage
 
     End Sub
 
-    Private Sub cmdDefinitionQueryAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmdDefinitionQueryAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdDefinitionQueryAdd.Click
         Dim bEdited As Boolean
         Dim frmDefinitionQuery As FENDEVEXDefinitionQueryEditor
         Dim pPropertySet As IPropertySet
@@ -422,32 +421,32 @@ Partial Public Class MapSeriesPropertyPage
     End Sub
 
 #Region "Coordinate System Extension Functions"
-    Private Sub chkCoordianteSystem_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub chkCoordianteSystem_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkCoordianteSystem.CheckStateChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub chkCoordinateSystemAddExtension_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub chkCoordinateSystemAddExtension_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkCoordinateSystemAddExtension.CheckStateChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub chkCoordinateSystemAddPath_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub chkCoordinateSystemAddPath_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkCoordinateSystemAddPath.CheckStateChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub txtCoordinateSystemExtension_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtCoordinateSystemExtension_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCoordinateSystemExtension.TextChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub txtCoordinateSystemPath_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtCoordinateSystemPath_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCoordinateSystemPath.TextChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub cmbCoordinateSystemField_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmbCoordinateSystemField_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbCoordinateSystemField.SelectedIndexChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
@@ -486,7 +485,7 @@ Partial Public Class MapSeriesPropertyPage
         MakeNodeCollection = aNodeList
     End Function
 
-    Private Sub cmdDefinitionQueryDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmdDefinitionQueryDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdDefinitionQueryDelete.Click
         Dim pNodes As Collection
         Dim pNode As TreeNode
         Dim sLayer As String
@@ -549,7 +548,7 @@ Partial Public Class MapSeriesPropertyPage
         Refresh()
     End Sub
 
-    Private Sub cmdDefinitionQueryEdit_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmdDefinitionQueryEdit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdDefinitionQueryEdit.Click
         Dim bEdited As Boolean
         Dim frmDefinitionQuery As FENDEVEXDefinitionQueryEditor
         Dim pPropertySet As IPropertySet
@@ -726,26 +725,26 @@ Partial Public Class MapSeriesPropertyPage
 #End Region
 
 #Region "Map Series Layer Extent"
-    Private Sub txtMinimumScale_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtMinimumScale_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtMinimumScale.TextChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub txtMaximumScale_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtMaximumScale_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtMaximumScale.TextChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 #End Region
 
 
-    Private Sub tvwDefinitionQueryLayers_AfterCheck(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs)
+    Private Sub tvwDefinitionQueryLayers_AfterCheck(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tvwDefinitionQueryLayers.AfterCheck
         ' Checking or unchecking a layer enables or disables its query. Only user changes are
         ' written, because the flag is set while check marks are restored.
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
 
-    Private Sub tvwDefinitionQueryLayers_AfterSelect(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs)
+    Private Sub tvwDefinitionQueryLayers_AfterSelect(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tvwDefinitionQueryLayers.AfterSelect
         ' Selecting a node only refreshes its description and stores nothing.
         If m_bInitializing = True Then Exit Sub
         DefinitionQueryDescription()

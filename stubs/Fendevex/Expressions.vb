@@ -1,6 +1,8 @@
 ' Stand-in for the maker's expression library (FENDEVEXExpressions, not to be had here): label
-' texts with $$KEY tokens taken from a collection and [FIELD] references taken from a row.
+' texts with $$KEY tokens taken from a collection and [FIELD] references taken from a row, and a
+' plain expression builder dialog.
 Imports System.Text.RegularExpressions
+Imports System.Windows.Forms
 Imports ESRI.ArcGIS.Geodatabase
 
 Namespace FENDEVEXExpressions
@@ -26,6 +28,30 @@ Namespace FENDEVEXExpressions
                                            Dim v = pRow.Value(pTable.FindField(m.Groups(1).Value))
                                            Return If(IsDBNull(v) OrElse v Is Nothing, "", CStr(v))
                                        End Function)
+        End Function
+
+        ''' <summary>Shows the text with the table's fields and the tokens with their descriptions;
+        ''' a double-clicked field or token is inserted. Returns the confirmed text, or "".</summary>
+        Public Function EditExpression(ByVal pTable As ITable, ByVal sExpression As String, ByVal pTokens As Collection, ByVal pDescriptions As Collection) As String
+            Using form As New Form With {.Text = "Expression Builder", .Width = 460, .Height = 360, .FormBorderStyle = FormBorderStyle.FixedDialog, .StartPosition = FormStartPosition.CenterScreen}
+                Dim fields As New ListBox With {.Name = "lstFields", .Left = 8, .Top = 8, .Width = 210, .Height = 150}
+                For i = 0 To pTable.Fields.FieldCount - 1
+                    If pTable.Fields.Field(i).Type <> esriFieldType.esriFieldTypeGeometry Then fields.Items.Add("[" & pTable.Fields.Field(i).Name & "]")
+                Next
+                Dim tokens As New ListBox With {.Name = "lstTokens", .Left = 226, .Top = 8, .Width = 210, .Height = 150}
+                For Each t As String In pTokens
+                    tokens.Items.Add(t & " - " & CStr(pDescriptions(t)))
+                Next
+                Dim text As New TextBox With {.Name = "txtExpression", .Left = 8, .Top = 166, .Width = 428, .Height = 100, .Multiline = True, .Text = sExpression}
+                AddHandler fields.DoubleClick, Sub() If fields.SelectedItem IsNot Nothing Then text.SelectedText = CStr(fields.SelectedItem)
+                AddHandler tokens.DoubleClick, Sub() If tokens.SelectedItem IsNot Nothing Then text.SelectedText = CStr(tokens.SelectedItem).Split(" "c)(0)
+                Dim ok As New Button With {.Name = "cmdOK", .Text = "OK", .Left = 280, .Top = 280, .DialogResult = DialogResult.OK}
+                Dim cancel As New Button With {.Name = "cmdCancel", .Text = "Cancel", .Left = 362, .Top = 280, .DialogResult = DialogResult.Cancel}
+                form.Controls.AddRange({fields, tokens, text, ok, cancel})
+                form.AcceptButton = ok
+                form.CancelButton = cancel
+                Return If(form.ShowDialog() = DialogResult.OK, text.Text, "")
+            End Using
         End Function
     End Class
 End Namespace
