@@ -61,8 +61,10 @@ Imports ESRI.ArcGIS.esriSystem
             ' DefinitionQueryProperties returns. On cancel, the properties keep the caller's own
             ' set and the name passed in.
             m_pDefinitionQueryProperties = pCopy.Copy(frmDefQuery.m_pDefinitionQueryProperties)
+            frmDefQuery.Dispose()
             Return True
         Else
+            frmDefQuery.Dispose()
             Return False
         End If
 

@@ -131,16 +131,16 @@ Partial Public Class MapSeriesPropertyPage
         If IsNumeric(txtAdjacentRotationTop.Text) Then
             ' Readers of these settings must use these key names exactly as spelled, or the
             ' rotations will not be found.
-            m_MapSeriesProperties.SetProperty("RotatateAdjacentTop", txtAdjacentRotationTop.Text)
+            m_MapSeriesProperties.SetProperty("RotatateAdjacentTop", CStr(txtAdjacentRotationTop.Value))
         End If
         If IsNumeric(txtAdjacentRotationBottom.Text) Then
-            m_MapSeriesProperties.SetProperty("RotatateAdjacentBottom", txtAdjacentRotationBottom.Text)
+            m_MapSeriesProperties.SetProperty("RotatateAdjacentBottom", CStr(txtAdjacentRotationBottom.Value))
         End If
         If IsNumeric(txtAdjacentRotationLeft.Text) Then
-            m_MapSeriesProperties.SetProperty("RotatateAdjacentLeft", txtAdjacentRotationLeft.Text)
+            m_MapSeriesProperties.SetProperty("RotatateAdjacentLeft", CStr(txtAdjacentRotationLeft.Value))
         End If
         If IsNumeric(txtAdjacentRotationRight.Text) Then
-            m_MapSeriesProperties.SetProperty("RotatateAdjacentRight", txtAdjacentRotationRight.Text)
+            m_MapSeriesProperties.SetProperty("RotatateAdjacentRight", CStr(txtAdjacentRotationRight.Value))
         End If
         If chkLabelTop.CheckState = CheckState.Checked Then
             m_MapSeriesProperties.SetProperty("LabelTop", True)

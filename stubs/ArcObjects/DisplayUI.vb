@@ -58,7 +58,9 @@ Namespace ESRI.ArcGIS.DisplayUI
                     text.Font.Name = font.Text
                     text.Size = CDbl(size.Value)
                 End If
-                If colour IsNot Nothing Then colour.RGB = Drawing.ColorTranslator.ToOle(swatch.BackColor)
+                Dim chosen As IColor = New RgbColor With {.RGB = Drawing.ColorTranslator.ToOle(swatch.BackColor)}
+                If text IsNot Nothing Then text.Color = chosen
+                If fill IsNot Nothing Then fill.Color = chosen
                 Return True
             End Using
         End Function

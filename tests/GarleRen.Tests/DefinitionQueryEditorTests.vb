@@ -44,8 +44,10 @@ Public Class DefinitionQueryEditorTests
     Public Sub EditDefinitionQueryReturnsWhatTheDialogSet()
         Dim h = Host()
         Dim editor As New FENDEVEXDefinitionQueryEditor
+        Dim dialog As Form = Nothing
         Dim ok = Edit(h, editor, TestHost.QueryProperties("<None>"), "<None>",
                       Sub(f)
+                          dialog = f
                           Find(Of ComboBox)(f, "cmbDefinitionQueryLayer").SelectedItem = "Parcels"
                           Find(Of ComboBox)(f, "cmbField1").SelectedItem = "ZONE"
                           Find(Of ComboBox)(f, "cmbIndexField1").SelectedItem = "NAME"
@@ -57,6 +59,7 @@ Public Class DefinitionQueryEditorTests
                           Find(Of Button)(f, "cmdOK").PerformClick()
                       End Sub)
         Assert.That(ok, [Is].True)
+        Assert.That(dialog.IsDisposed, [Is].True)
         Assert.That(editor.LayerName, [Is].EqualTo("Parcels"))
         Dim p = editor.DefinitionQueryProperties
         Assert.That({p.GetProperty("LayerName"), p.GetProperty("FirstQueryLayerExpression"), p.GetProperty("FirstQueryIndexLayerExpression"), p.GetProperty("FirstQueryExpressionOperator"),
@@ -142,12 +145,15 @@ Public Class DefinitionQueryEditorTests
         Dim h = Host()
         Dim editor As New FENDEVEXDefinitionQueryEditor
         Dim given = TestHost.QueryProperties("Parcels", "FirstQueryLayerExpression", "ZONE")
+        Dim dialog As Form = Nothing
         Dim ok = Edit(h, editor, given, "Parcels",
                       Sub(f)
+                          dialog = f
                           Find(Of ComboBox)(f, "cmbDefinitionQueryLayer").SelectedItem = "Roads"
                           Find(Of Button)(f, "cmdCancel").PerformClick()
                       End Sub)
         Assert.That(ok, [Is].False)
+        Assert.That(dialog.IsDisposed, [Is].True)
         Assert.That(editor.LayerName, [Is].EqualTo("Parcels"))
         Assert.That(editor.DefinitionQueryProperties, [Is].SameAs(given))
         Assert.That(given.GetProperty("FirstQueryLayerExpression"), [Is].EqualTo("ZONE"))

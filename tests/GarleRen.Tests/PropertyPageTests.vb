@@ -147,6 +147,31 @@ Public Class PropertyPageTests
     End Sub
 
     <Test>
+    Public Sub RotationArrowsStoreTheValueTheyShow()
+        Dim host As New TestHost("a", 1)
+        host.Attach("Version", 8)
+        Dim page = Open(host)
+        Dim box = Find(Of NumericUpDown)(page, "txtAdjacentRotationBottom")
+        box.UpButton()
+        box.UpButton()
+        Apply(page)
+        Assert.That(Stored(host).GetProperty("RotatateAdjacentBottom"), [Is].EqualTo("2"))
+    End Sub
+
+    <Test>
+    Public Sub AColourChosenForTheGreyMaskSymbolIsKept()
+        Dim host As New TestHost("a", 1)
+        host.Attach("Version", 8)
+        Dim page = Open(host)
+        TestHost.ClosingDialogs(Sub() Click(page, "cmdSymbolProps"), Sub(f)
+                                                                         Find(Of Button)(f, "cmdColor").BackColor = Drawing.Color.Red
+                                                                         f.DialogResult = DialogResult.OK
+                                                                     End Sub)
+        Apply(page)
+        Assert.That(CType(Stored(host).GetProperty("MaskSymbol"), IFillSymbol).Color.RGB, [Is].EqualTo(RGB(255, 0, 0)))
+    End Sub
+
+    <Test>
     Public Sub ANewIndexLayerResetsItsFields()
         Dim host As New TestHost("a", 1)
         Dim other As New ESRI.ArcGIS.Geodatabase.FeatureClass("Other", ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryPolygon)
