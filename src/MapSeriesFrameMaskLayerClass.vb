@@ -33,7 +33,7 @@ Imports ESRI.ArcGIS.Carto
             'Set flags and properties defined in this class
             m_bVisible = True
             ' The level is stored as 0–100, while the display filter works on 0–255. The filter's
-            ' own level is only set in the Transparency setters, not here.
+            ' own level is set in the Transparency setters and in Load, not here.
             m_iTransparency = 50
             m_iScale = 200
             Dim pGrayColor As IGrayColor = New GrayColor
@@ -109,6 +109,7 @@ Imports ESRI.ArcGIS.Carto
             Exit Sub
         End If
         m_iTransparency = Stream.Read
+        m_pDisplayFilter.Transparency = 255 - m_iTransparency * 255 / (100)
         m_iScale = Stream.Read
         m_pMaskSymbol = Stream.Read
         m_pMaskShape = Stream.Read

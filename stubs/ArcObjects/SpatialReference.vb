@@ -1,5 +1,7 @@
 ' Stand-in for the host's spatial references (ArcObjects Geometry library): coordinate systems
-' are read from WKT or .prj files by ProjNET; a numeric code gives a reference that carries it.
+' are read from WKT or .prj files by ProjNET. Of the numeric codes, ProjNET builds 4326, 3857 and
+' the WGS 84 UTM zones (32601-32660, 32701-32760); any other code gives a reference that only
+' carries the number, and geometry is not projected into it.
 Namespace ESRI.ArcGIS.Geometry
     Public Interface ISpatialReference
         ReadOnly Property Name As String
@@ -55,7 +57,14 @@ Namespace ESRI.ArcGIS.Geometry
             Return SpatialReference.FromWkt(IO.File.ReadAllText(prjFile))
         End Function
         Public Function CreateSpatialReference(ByVal factoryCode As Integer) As ISpatialReference Implements ISpatialReferenceFactory3.CreateSpatialReference
-            Return New SpatialReference(CStr(factoryCode), factoryCode, Nothing)
+            Dim cs As ProjNet.CoordinateSystems.CoordinateSystem = Nothing
+            Select Case factoryCode
+                Case 4326 : cs = ProjNet.CoordinateSystems.GeographicCoordinateSystem.WGS84
+                Case 3857 : cs = ProjNet.CoordinateSystems.ProjectedCoordinateSystem.WebMercator
+                Case 32601 To 32660 : cs = ProjNet.CoordinateSystems.ProjectedCoordinateSystem.WGS84_UTM(factoryCode - 32600, True)
+                Case 32701 To 32760 : cs = ProjNet.CoordinateSystems.ProjectedCoordinateSystem.WGS84_UTM(factoryCode - 32700, False)
+            End Select
+            Return New SpatialReference(If(cs Is Nothing, CStr(factoryCode), cs.Name), factoryCode, cs)
         End Function
         Public Sub CreateESRISpatialReference(ByVal prj As String, ByRef spatialReference As ISpatialReference, ByRef cBytesRead As Integer) Implements ISpatialReferenceFactory3.CreateESRISpatialReference
             spatialReference = Geometry.SpatialReference.FromWkt(prj)

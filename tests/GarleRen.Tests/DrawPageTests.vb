@@ -92,14 +92,17 @@ Public Class DrawPageTests
         IO.Directory.CreateDirectory(folder)
         IO.File.WriteAllText(IO.Path.Combine(folder, "utm33.prj"), Wkt)
         Dim host As New TestHost()
+        host.Index.SpatialReference = SpatialReference.FromWkt(Wkt)
         host.Index.AddField("CS", esriFieldType.esriFieldTypeString)
-        For Each value In {"utm33", "32633", Wkt, "not a system"}
+        For Each value In {"utm33", "32632", Wkt, "not a system"}
             host.Index.AddFeature(TestHost.Square(host.Index.FeatureCount(Nothing) * 1000, 0, 1000), "p", 1, value)
         Next
         host.Draw(1, "Version", 8, "CoordianteSystemUpdate", True, "CoordianteSystemField", "CS", "CoordianteSystemAddPath", True, "CoordianteSystemPath", folder & IO.Path.DirectorySeparatorChar, "CoordianteSystemAddExtension", True)
         Assert.That(host.Map.SpatialReference.Name, [Is].EqualTo("WGS_1984_UTM_Zone_33N"))
         host.Draw(2, "Version", 8, "CoordianteSystemUpdate", True, "CoordianteSystemField", "CS")
-        Assert.That(host.Map.SpatialReference.FactoryCode, [Is].EqualTo(32633))
+        Assert.That(host.Map.SpatialReference.FactoryCode, [Is].EqualTo(32632))
+        ' Page 2's centre, (1500, 500) in zone 33N, lies at 10.5247 E 0.0045 N: (669680.5, 498.6) in zone 32N.
+        Assert.That({host.Map.Extent.XMin + host.Map.Extent.Width / 2, host.Map.Extent.YMin + host.Map.Extent.Height / 2}, [Is].EqualTo({669680.5, 498.6}).Within(1.0))
         host.Turn(3)
         Assert.That(host.Map.SpatialReference.Name, [Is].EqualTo("WGS_1984_UTM_Zone_33N"))
         Dim before = host.Map.SpatialReference

@@ -96,15 +96,19 @@ Public Class MaskTests
     Public Sub MaskLayerSavesAndLoads()
         Dim layer As IMaskLayer = New MapSeriesFrameMaskLayerClass
         layer.Shape = TestHost.Square(0, 0, 10)
-        layer.Transparency = 30
+        layer.Transparency = 40
         layer.SymbolScale = 500
         Dim stream As New VariantStreamIO()
         CType(layer, MapSeriesFrameMaskLayerClass).Save(stream)
         Dim loaded As IMaskLayer = New MapSeriesFrameMaskLayerClass
         CType(loaded, MapSeriesFrameMaskLayerClass).Load(stream)
-        Assert.That({loaded.Transparency, loaded.SymbolScale}, [Is].EqualTo({30, 500}))
+        Assert.That({loaded.Transparency, loaded.SymbolScale}, [Is].EqualTo({40, 500}))
         Assert.That(CType(loaded.Shape, IArea).Area, [Is].EqualTo(100).Within(0.001))
         Assert.That(loaded.Symbol, [Is].InstanceOf(Of SimpleFillSymbol))
         Assert.That(CType(loaded, MapSeriesFrameMaskLayerClass).Extent.Width, [Is].EqualTo(10).Within(0.001))
+        Dim display As New RecordingDisplay()
+        CType(loaded, MapSeriesFrameMaskLayerClass).Draw(esriDrawPhase.esriDPGeography, display, Nothing)
+        CType(loaded, MapSeriesFrameMaskLayerClass).Draw(esriDrawPhase.esriDPAnnotation, display, Nothing)
+        Assert.That(CType(display.Record.Single().Filter, ITransparencyDisplayFilter).Transparency, [Is].EqualTo(153))
     End Sub
 End Class
