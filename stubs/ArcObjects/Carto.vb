@@ -185,28 +185,22 @@ Namespace ESRI.ArcGIS.Carto
         Function [Next]() As IElement
         Sub AddElement(ByVal Element As IElement, ByVal zorder As Integer)
         Sub DeleteElement(ByVal Element As IElement)
-        Sub DeleteAllElements()
     End Interface
 
     Public Interface IGraphicsContainerSelect
         Sub UnselectAllElements()
-        Sub SelectElement(ByVal Element As IElement)
-        ReadOnly Property ElementSelectionCount As Integer
     End Interface
 
     Public Interface IActiveView
         Property Extent As IEnvelope
         ReadOnly Property ScreenDisplay As IScreenDisplay
-        ReadOnly Property FocusMap As IMap
         Sub Refresh()
-        Sub PartialRefresh(ByVal phase As Integer, ByVal data As Object, ByVal envelope As IEnvelope)
     End Interface
 
     ''' <summary>Elements in drawing order, walked with Reset and Next.</summary>
     Public MustInherit Class GraphicsViewBase
         Implements IGraphicsContainer, IGraphicsContainerSelect
         Public ReadOnly Elements As New List(Of IElement)
-        Private ReadOnly m_selected As New List(Of IElement)
         Private m_pos As Integer
         Public Sub Reset() Implements IGraphicsContainer.Reset
             m_pos = 0
@@ -224,24 +218,10 @@ Namespace ESRI.ArcGIS.Carto
             If i < 0 Then Return
             Elements.RemoveAt(i)
             If i < m_pos Then m_pos -= 1
-            m_selected.Remove(Element)
         End Sub
-        Public Sub DeleteAllElements() Implements IGraphicsContainer.DeleteAllElements
-            Elements.Clear()
-            m_selected.Clear()
-            m_pos = 0
-        End Sub
+        ''' <summary>Nothing is selected here: elements are only added and deleted by code.</summary>
         Public Sub UnselectAllElements() Implements IGraphicsContainerSelect.UnselectAllElements
-            m_selected.Clear()
         End Sub
-        Public Sub SelectElement(ByVal Element As IElement) Implements IGraphicsContainerSelect.SelectElement
-            m_selected.Add(Element)
-        End Sub
-        Public ReadOnly Property ElementSelectionCount As Integer Implements IGraphicsContainerSelect.ElementSelectionCount
-            Get
-                Return m_selected.Count
-            End Get
-        End Property
     End Class
 
     Public Interface IPageLayout
@@ -266,19 +246,10 @@ Namespace ESRI.ArcGIS.Carto
                 Return m_display
             End Get
         End Property
-        ''' <summary>The map of the first map frame on the page.</summary>
-        Public ReadOnly Property FocusMap As IMap Implements IActiveView.FocusMap
-            Get
-                Dim f = Elements.OfType(Of IMapFrame)().FirstOrDefault()
-                Return If(f Is Nothing, Nothing, f.Map)
-            End Get
-        End Property
         Public Sub Refresh() Implements IActiveView.Refresh
             For Each f In Elements.OfType(Of IMapFrame)()
                 CType(f.Map, IActiveView).Refresh()
             Next
-        End Sub
-        Public Sub PartialRefresh(ByVal phase As Integer, ByVal data As Object, ByVal envelope As IEnvelope) Implements IActiveView.PartialRefresh
         End Sub
     End Class
 #End Region
@@ -394,11 +365,6 @@ Namespace ESRI.ArcGIS.Carto
                 Return m_display
             End Get
         End Property
-        Public ReadOnly Property FocusMap As IMap Implements IActiveView.FocusMap
-            Get
-                Return Me
-            End Get
-        End Property
         ''' <summary>Draws the visible dynamic layers on the map's display, as the host would.</summary>
         Public Sub Refresh() Implements IActiveView.Refresh
             m_display.Record.Clear()
@@ -406,8 +372,6 @@ Namespace ESRI.ArcGIS.Carto
                 Dim l = TryCast(m_layers(i), ESRI.ArcGIS.ADF.BaseClasses.BaseDynamicLayer)
                 If l IsNot Nothing AndAlso l.Visible Then l.Draw(esriDrawPhase.esriDPGeography, m_display, Nothing)
             Next
-        End Sub
-        Public Sub PartialRefresh(ByVal phase As Integer, ByVal data As Object, ByVal envelope As IEnvelope) Implements IActiveView.PartialRefresh
         End Sub
     End Class
 #End Region

@@ -24,20 +24,8 @@ Namespace ESRI.ArcGIS.Display
         esriDDPCompiled = 1
     End Enum
 
-    Public Enum esriSimpleFillStyle
-        esriSFSSolid = 0
-        esriSFSNull = 1
-    End Enum
-
     Public Interface IColor
         Property RGB As Integer
-    End Interface
-
-    Public Interface IRgbColor
-        Inherits IColor
-        Property Red As Integer
-        Property Green As Integer
-        Property Blue As Integer
     End Interface
 
     Public Interface IGrayColor
@@ -47,32 +35,8 @@ Namespace ESRI.ArcGIS.Display
 
     ''' <summary>RGB is packed as VB's RGB function packs it: red + green * 256 + blue * 65536.</summary>
     Public Class RgbColor
-        Implements IRgbColor, ESRI.ArcGIS.esriSystem.IClone
+        Implements IColor, ESRI.ArcGIS.esriSystem.IClone
         Public Property RGB As Integer Implements IColor.RGB
-        Public Property Red As Integer Implements IRgbColor.Red
-            Get
-                Return RGB And &HFF
-            End Get
-            Set(value As Integer)
-                RGB = (RGB And &HFFFF00) Or value
-            End Set
-        End Property
-        Public Property Green As Integer Implements IRgbColor.Green
-            Get
-                Return (RGB >> 8) And &HFF
-            End Get
-            Set(value As Integer)
-                RGB = (RGB And &HFF00FF) Or (value << 8)
-            End Set
-        End Property
-        Public Property Blue As Integer Implements IRgbColor.Blue
-            Get
-                Return (RGB >> 16) And &HFF
-            End Get
-            Set(value As Integer)
-                RGB = (RGB And &HFFFF) Or (value << 16)
-            End Set
-        End Property
         Public Function Clone() As ESRI.ArcGIS.esriSystem.IClone Implements ESRI.ArcGIS.esriSystem.IClone.Clone
             Return CType(MemberwiseClone(), RgbColor)
         End Function
@@ -121,7 +85,6 @@ Namespace ESRI.ArcGIS.Display
 
     Public Interface ISimpleFillSymbol
         Inherits IFillSymbol
-        Property Style As esriSimpleFillStyle
     End Interface
 
     Public Interface ILineSymbol
@@ -130,8 +93,6 @@ Namespace ESRI.ArcGIS.Display
     End Interface
 
     Public Interface IMarkerSymbol
-        Property Color As IColor
-        Property Size As Double
     End Interface
 
     ''' <summary>What all symbols share: cloning, and drawing that a renderer would do.</summary>
@@ -184,14 +145,6 @@ Namespace ESRI.ArcGIS.Display
         Implements ISimpleFillSymbol
         Public Property Color As IColor = New RgbColor() Implements IFillSymbol.Color
         Public Property Outline As ILineSymbol = New SimpleLineSymbol() Implements IFillSymbol.Outline
-        Public Property Style As esriSimpleFillStyle Implements ISimpleFillSymbol.Style
-    End Class
-
-    Public Class SimpleMarkerSymbol
-        Inherits SymbolBase
-        Implements IMarkerSymbol
-        Public Property Color As IColor = New RgbColor() Implements IMarkerSymbol.Color
-        Public Property Size As Double = 8 Implements IMarkerSymbol.Size
     End Class
 
     Public Interface IDisplayFilter

@@ -9,7 +9,6 @@ Imports ESRI.ArcGIS.Carto
 
 Namespace ESRI.ArcGIS.Framework
     Public Interface IDocument
-        ReadOnly Property Title As String
         ReadOnly Property CommandBars As ICommandBars
     End Interface
 
@@ -166,7 +165,6 @@ Namespace ESRI.ArcGIS.ArcMapUI
     Public Interface IMxDocument
         Property ActiveView As IActiveView
         ReadOnly Property PageLayout As IPageLayout
-        ReadOnly Property FocusMap As IMap
         ReadOnly Property Maps As IMaps
         ReadOnly Property CurrentContentsView As IContentsView
         Sub UpdateContents()
@@ -184,11 +182,6 @@ Namespace ESRI.ArcGIS.ArcMapUI
         Public Sub New()
             ActiveView = m_layout
         End Sub
-        Public ReadOnly Property Title As String Implements ESRI.ArcGIS.Framework.IDocument.Title
-            Get
-                Return "Untitled"
-            End Get
-        End Property
         Public ReadOnly Property CommandBars As ESRI.ArcGIS.Framework.ICommandBars Implements ESRI.ArcGIS.Framework.IDocument.CommandBars
             Get
                 Return m_commands
@@ -197,11 +190,6 @@ Namespace ESRI.ArcGIS.ArcMapUI
         Public ReadOnly Property PageLayout As IPageLayout Implements IMxDocument.PageLayout
             Get
                 Return m_layout
-            End Get
-        End Property
-        Public ReadOnly Property FocusMap As IMap Implements IMxDocument.FocusMap
-            Get
-                Return If(m_maps.Count > 0, m_maps(0), Nothing)
             End Get
         End Property
         Public ReadOnly Property Maps As IMaps Implements IMxDocument.Maps

@@ -17,19 +17,11 @@ Namespace ESRI.ArcGIS.Geodatabase
     End Enum
 
     Public Enum esriSpatialRelEnum
-        esriSpatialRelUndefined = 0
         esriSpatialRelIntersects = 1
-        esriSpatialRelEnvelopeIntersects = 2
-        esriSpatialRelTouches = 4
-        esriSpatialRelOverlaps = 5
-        esriSpatialRelCrosses = 6
-        esriSpatialRelWithin = 7
-        esriSpatialRelContains = 8
     End Enum
 
     Public Interface IField
         ReadOnly Property Name As String
-        ReadOnly Property AliasName As String
         ReadOnly Property Type As esriFieldType
     End Interface
 
@@ -47,11 +39,6 @@ Namespace ESRI.ArcGIS.Geodatabase
             m_type = type
         End Sub
         Public ReadOnly Property Name As String Implements IField.Name
-            Get
-                Return m_name
-            End Get
-        End Property
-        Public ReadOnly Property AliasName As String Implements IField.AliasName
             Get
                 Return m_name
             End Get
@@ -87,7 +74,6 @@ Namespace ESRI.ArcGIS.Geodatabase
     End Interface
 
     Public Interface IRelQueryTable
-        ReadOnly Property SourceTable As ITable
     End Interface
 
     Public Interface IRow
@@ -166,7 +152,6 @@ Namespace ESRI.ArcGIS.Geodatabase
 
     Public Interface IQueryFilter
         Property WhereClause As String
-        Property SubFields As String
     End Interface
 
     Public Interface ISpatialFilter
@@ -179,7 +164,6 @@ Namespace ESRI.ArcGIS.Geodatabase
     Public Class QueryFilter
         Implements IQueryFilter
         Public Property WhereClause As String = "" Implements IQueryFilter.WhereClause
-        Public Property SubFields As String = "*" Implements IQueryFilter.SubFields
     End Class
 
     Public Class SpatialFilter
@@ -234,7 +218,6 @@ Namespace ESRI.ArcGIS.Geodatabase
         ReadOnly Property AliasName As String
         ReadOnly Property ShapeType As esriGeometryType
         ReadOnly Property ShapeFieldName As String
-        ReadOnly Property OIDFieldName As String
         ReadOnly Property Fields As IFields
         Function FindField(ByVal Name As String) As Integer
         Function FeatureCount(ByVal QueryFilter As IQueryFilter) As Integer
@@ -355,11 +338,6 @@ Namespace ESRI.ArcGIS.Geodatabase
                 Return "Shape"
             End Get
         End Property
-        Public ReadOnly Property OIDFieldName As String Implements IFeatureClass.OIDFieldName
-            Get
-                Return "FID"
-            End Get
-        End Property
         Public ReadOnly Property Fields As IFields Implements IFeatureClass.Fields, ITable.Fields
             Get
                 Return m_fields
@@ -398,21 +376,9 @@ Namespace ESRI.ArcGIS.Geodatabase
             Dim sf = TryCast(filter, ISpatialFilter)
             If sf IsNot Nothing AndAlso sf.Geometry IsNot Nothing Then
                 Dim g = CType(sf.Geometry, GeometryBase).ToNts()
-                result = result.FindAll(Function(r) Relates(CType(r.m_shape, GeometryBase).ToNts(), g, sf.SpatialRel))
+                result = result.FindAll(Function(r) CType(r.m_shape, GeometryBase).ToNts().Intersects(g))
             End If
             Return result
-        End Function
-
-        Private Shared Function Relates(ByVal a As NetTopologySuite.Geometries.Geometry, ByVal b As NetTopologySuite.Geometries.Geometry, ByVal rel As esriSpatialRelEnum) As Boolean
-            Select Case rel
-                Case esriSpatialRelEnum.esriSpatialRelEnvelopeIntersects : Return a.EnvelopeInternal.Intersects(b.EnvelopeInternal)
-                Case esriSpatialRelEnum.esriSpatialRelTouches : Return a.Touches(b)
-                Case esriSpatialRelEnum.esriSpatialRelOverlaps : Return a.Overlaps(b)
-                Case esriSpatialRelEnum.esriSpatialRelCrosses : Return a.Crosses(b)
-                Case esriSpatialRelEnum.esriSpatialRelWithin : Return a.Within(b)
-                Case esriSpatialRelEnum.esriSpatialRelContains : Return a.Contains(b)
-                Case Else : Return a.Intersects(b)
-            End Select
         End Function
 
         Private Shared Function ColumnType(ByVal t As esriFieldType) As Type
@@ -445,39 +411,15 @@ Namespace ESRI.ArcGIS.Geodatabase
     End Class
 
     Public Interface IStatisticsResults
-        ReadOnly Property Count As Integer
-        ReadOnly Property Minimum As Double
         ReadOnly Property Maximum As Double
-        ReadOnly Property Sum As Double
-        ReadOnly Property Mean As Double
     End Interface
 
     Public Class StatisticsResults
         Implements IStatisticsResults
         Friend m_values As New List(Of Double)
-        Public ReadOnly Property Count As Integer Implements IStatisticsResults.Count
-            Get
-                Return m_values.Count
-            End Get
-        End Property
-        Public ReadOnly Property Minimum As Double Implements IStatisticsResults.Minimum
-            Get
-                Return If(m_values.Count = 0, 0, m_values.Min())
-            End Get
-        End Property
         Public ReadOnly Property Maximum As Double Implements IStatisticsResults.Maximum
             Get
                 Return If(m_values.Count = 0, 0, m_values.Max())
-            End Get
-        End Property
-        Public ReadOnly Property Sum As Double Implements IStatisticsResults.Sum
-            Get
-                Return m_values.Sum()
-            End Get
-        End Property
-        Public ReadOnly Property Mean As Double Implements IStatisticsResults.Mean
-            Get
-                Return If(m_values.Count = 0, 0, m_values.Average())
             End Get
         End Property
     End Class

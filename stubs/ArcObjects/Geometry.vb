@@ -34,7 +34,6 @@ Namespace ESRI.ArcGIS.Geometry
         ReadOnly Property Envelope As IEnvelope
         Property SpatialReference As ISpatialReference
         ReadOnly Property IsEmpty As Boolean
-        Sub SetEmpty()
         Sub Project(ByVal newReferenceSystem As ISpatialReference)
     End Interface
 
@@ -86,7 +85,6 @@ Namespace ESRI.ArcGIS.Geometry
     Public Interface IArea
         ReadOnly Property Area As Double
         ReadOnly Property Centroid As IPoint
-        ReadOnly Property LabelPoint As IPoint
     End Interface
 
     Public Interface IPointCollection
@@ -96,16 +94,13 @@ Namespace ESRI.ArcGIS.Geometry
     End Interface
 
     Public Interface IGeometryCollection
-        ReadOnly Property GeometryCount As Integer
         ReadOnly Property Geometry(ByVal Index As Integer) As IGeometry
     End Interface
 
     Public Interface ITopologicalOperator
-        ReadOnly Property IsKnownSimple As Boolean
         Function Buffer(ByVal distance As Double) As IGeometry
         Function Difference(ByVal other As IGeometry) As IGeometry
         Function Intersect(ByVal other As IGeometry, ByVal resultDimension As esriGeometryDimension) As IGeometry
-        Function Union(ByVal other As IGeometry) As IGeometry
         Sub Simplify()
     End Interface
 
@@ -173,10 +168,6 @@ Namespace ESRI.ArcGIS.Geometry
             End Get
         End Property
 
-        Public Sub SetEmpty() Implements IGeometry.SetEmpty
-            SetNts(Factory.CreateGeometryCollection())
-        End Sub
-
         Public Sub Project(ByVal target As ISpatialReference) Implements IGeometry.Project
             Dim src = TryCast(m_sr, SpatialReference), dst = TryCast(target, SpatialReference)
             If src IsNot Nothing AndAlso dst IsNot Nothing AndAlso src.CoordinateSystem IsNot Nothing AndAlso dst.CoordinateSystem IsNot Nothing AndAlso Not src.IsSame(dst) Then
@@ -237,16 +228,9 @@ Namespace ESRI.ArcGIS.Geometry
             End Select
         End Function
 
-        Public ReadOnly Property IsKnownSimple As Boolean Implements ITopologicalOperator.IsKnownSimple
-            Get
-                Return m_knownSimple
-            End Get
-        End Property
-        Private m_knownSimple As Boolean
-
+        ''' <summary>A hint only: the NetTopologySuite operations need no such flag.</summary>
         Public WriteOnly Property IsKnownSimple_2 As Boolean Implements ITopologicalOperator2.IsKnownSimple_2
             Set(value As Boolean)
-                m_knownSimple = value
             End Set
         End Property
 
@@ -256,10 +240,6 @@ Namespace ESRI.ArcGIS.Geometry
 
         Public Function Difference(ByVal other As IGeometry) As IGeometry Implements ITopologicalOperator.Difference
             Return Wrap(ToNts().Difference(NtsOf(other)), Dimension(), m_sr)
-        End Function
-
-        Public Function Union(ByVal other As IGeometry) As IGeometry Implements ITopologicalOperator.Union
-            Return Wrap(ToNts().Union(NtsOf(other)), Dimension(), m_sr)
         End Function
 
         ''' <summary>Keeps the parts of the intersection of the asked dimension; for lines and points the
@@ -290,7 +270,6 @@ Namespace ESRI.ArcGIS.Geometry
         Public Sub Simplify() Implements ITopologicalOperator.Simplify
             Dim g = ToNts()
             If Not g.IsValid Then SetNts(NetTopologySuite.Geometries.Utilities.GeometryFixer.Fix(g))
-            m_knownSimple = True
         End Sub
 
         ''' <summary>Cuts into the part left of the cutter and the part right of it.</summary>
@@ -501,11 +480,6 @@ Namespace ESRI.ArcGIS.Geometry
                 Return PointFrom(New Coordinate((m_xmin + m_xmax) / 2, (m_ymin + m_ymax) / 2), m_sr)
             End Get
         End Property
-        Public ReadOnly Property LabelPoint As IPoint Implements IArea.LabelPoint
-            Get
-                Return Centroid
-            End Get
-        End Property
         Public Overrides Function ToNts() As NtsGeometry
             If Double.IsNaN(m_xmin) Then Return Factory.CreatePolygon()
             Return Factory.ToGeometry(New NtsEnvelope(m_xmin, m_xmax, m_ymin, m_ymax))
@@ -574,17 +548,7 @@ Namespace ESRI.ArcGIS.Geometry
 
     Public MustInherit Class CurveBase
         Inherits PointCollectionBase
-        Implements ICurve, IGeometryCollection
-        Public ReadOnly Property GeometryCount As Integer Implements IGeometryCollection.GeometryCount
-            Get
-                Return ToNts().NumGeometries
-            End Get
-        End Property
-        Public ReadOnly Property Geometry(ByVal Index As Integer) As IGeometry Implements IGeometryCollection.Geometry
-            Get
-                Return Wrap(ToNts().GetGeometryN(Index), Dimension(), m_sr)
-            End Get
-        End Property
+        Implements ICurve
         Public ReadOnly Property Length As Double Implements ICurve.Length
             Get
                 Return ToNts().Length
@@ -693,11 +657,6 @@ Namespace ESRI.ArcGIS.Geometry
                 Return PointFrom(ToNts().Centroid.Coordinate, m_sr)
             End Get
         End Property
-        Public ReadOnly Property LabelPoint As IPoint Implements IArea.LabelPoint
-            Get
-                Return PointFrom(ToNts().InteriorPoint.Coordinate, m_sr)
-            End Get
-        End Property
     End Class
 
     Public Class Multipoint
@@ -719,11 +678,6 @@ Namespace ESRI.ArcGIS.Geometry
         Public Sub Add(ByVal g As IGeometry)
             m_items.Add(g)
         End Sub
-        Public ReadOnly Property GeometryCount As Integer Implements IGeometryCollection.GeometryCount
-            Get
-                Return m_items.Count
-            End Get
-        End Property
         Public ReadOnly Property Geometry(ByVal Index As Integer) As IGeometry Implements IGeometryCollection.Geometry
             Get
                 Return m_items(Index)

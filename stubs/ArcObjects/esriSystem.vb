@@ -10,16 +10,12 @@ Namespace stdole
     Public Interface IFontDisp
         Property Name As String
         Property Size As Decimal
-        Property Bold As Boolean
-        Property Italic As Boolean
     End Interface
 
     Public Class StdFont
         Implements IFontDisp, ESRI.ArcGIS.esriSystem.IClone
         Public Property Name As String = "Arial" Implements IFontDisp.Name
         Public Property Size As Decimal = 8 Implements IFontDisp.Size
-        Public Property Bold As Boolean Implements IFontDisp.Bold
-        Public Property Italic As Boolean Implements IFontDisp.Italic
         Public Function Clone() As ESRI.ArcGIS.esriSystem.IClone Implements ESRI.ArcGIS.esriSystem.IClone.Clone
             Return CType(MemberwiseClone(), StdFont)
         End Function
@@ -43,7 +39,6 @@ Namespace ESRI.ArcGIS.esriSystem
         Sub SetProperty(ByVal Name As String, ByVal Value As Object)
         Sub RemoveProperty(ByVal Name As String)
         Sub GetAllProperties(ByRef names As Object, ByRef values As Object)
-        Function IsEqual(ByVal PropertySet As IPropertySet) As Boolean
     End Interface
 
     ''' <summary>Named values in the order they were first set; names match without regard to case.</summary>
@@ -84,14 +79,6 @@ Namespace ESRI.ArcGIS.esriSystem
             values = v
         End Sub
 
-        Public Function IsEqual(ByVal other As IPropertySet) As Boolean Implements IPropertySet.IsEqual
-            If other Is Nothing OrElse other.Count <> Count Then Return False
-            For Each n In m_names
-                If Not Object.Equals(GetProperty(n), other.GetProperty(n)) Then Return False
-            Next
-            Return True
-        End Function
-
         ''' <summary>A deep copy: values that can be copied are copied too.</summary>
         Public Function Clone() As IClone Implements IClone.Clone
             Dim p As New PropertySet
@@ -104,7 +91,6 @@ Namespace ESRI.ArcGIS.esriSystem
 
     Public Interface IObjectCopy
         Function Copy(ByVal pInObject As Object) As Object
-        Sub Overwrite(ByVal pInObject As Object, ByRef pOverwriteObject As Object)
     End Interface
 
     ''' <summary>Copies property sets, symbols, geometries and layers through their IClone.</summary>
@@ -113,10 +99,6 @@ Namespace ESRI.ArcGIS.esriSystem
         Public Function Copy(ByVal pInObject As Object) As Object Implements IObjectCopy.Copy
             Return DeepCopy(pInObject)
         End Function
-
-        Public Sub Overwrite(ByVal pInObject As Object, ByRef pOverwriteObject As Object) Implements IObjectCopy.Overwrite
-            pOverwriteObject = DeepCopy(pInObject)
-        End Sub
 
         Friend Shared Function DeepCopy(ByVal o As Object) As Object
             If TypeOf o Is IClone Then Return CType(o, IClone).Clone()
@@ -131,11 +113,8 @@ Namespace ESRI.ArcGIS.esriSystem
     Public Interface ISet
         ReadOnly Property Count As Integer
         Sub Add(ByVal unk As Object)
-        Sub Remove(ByVal unk As Object)
-        Sub RemoveAll()
         Sub Reset()
         Function [Next]() As Object
-        Function Find(ByVal unk As Object) As Boolean
     End Interface
 
     Public Class [Set]
@@ -150,12 +129,6 @@ Namespace ESRI.ArcGIS.esriSystem
         Public Sub Add(ByVal unk As Object) Implements ISet.Add
             m_items.Add(unk)
         End Sub
-        Public Sub Remove(ByVal unk As Object) Implements ISet.Remove
-            m_items.Remove(unk)
-        End Sub
-        Public Sub RemoveAll() Implements ISet.RemoveAll
-            m_items.Clear()
-        End Sub
         Public Sub Reset() Implements ISet.Reset
             m_pos = 0
         End Sub
@@ -164,24 +137,15 @@ Namespace ESRI.ArcGIS.esriSystem
             m_pos += 1
             Return m_items(m_pos - 1)
         End Function
-        Public Function Find(ByVal unk As Object) As Boolean Implements ISet.Find
-            Return m_items.Contains(unk)
-        End Function
-    End Class
-
-    Public Class SetClass
-        Inherits [Set]
     End Class
 
     Public Interface IUID
         Property Value As Object
-        Property SubType As Integer
     End Interface
 
     Public Class UID
         Implements IUID
         Public Property Value As Object Implements IUID.Value
-        Public Property SubType As Integer Implements IUID.SubType
     End Class
 
     Public Class UIDClass
@@ -208,6 +172,5 @@ Namespace ESRI.ArcGIS.esriSystem
     End Class
 
     Public Interface ITrackCancel
-        Function [Continue]() As Boolean
     End Interface
 End Namespace
