@@ -248,10 +248,10 @@ Partial Public Class MapSeriesPropertyPage
         End If
         ' The angles are always written to the boxes. Automatic rotation only disables the boxes,
         ' so the manual values survive switching it off.
-        txtAdjacentRotationTop.Text = CStr(m_lRotatateAdjacentTop)
-        txtAdjacentRotationBottom.Text = CStr(m_lRotatateAdjacentBottom)
-        txtAdjacentRotationLeft.Text = CStr(m_lRotatateAdjacentLeft)
-        txtAdjacentRotationRight.Text = CStr(m_lRotatateAdjacentRight)
+        txtAdjacentRotationTop.Value = m_lRotatateAdjacentTop
+        txtAdjacentRotationBottom.Value = m_lRotatateAdjacentBottom
+        txtAdjacentRotationLeft.Value = m_lRotatateAdjacentLeft
+        txtAdjacentRotationRight.Value = m_lRotatateAdjacentRight
         If m_bAutoRotateAdjacent Then
             txtAdjacentRotationTop.Enabled = False
             txtAdjacentRotationBottom.Enabled = False

@@ -159,6 +159,16 @@ Public Class PropertyPageTests
     End Sub
 
     <Test>
+    Public Sub LoadedRotationAnglesAreKeptOnApply()
+        Dim host As New TestHost("a", 1)
+        host.Attach("Version", 8, "AutoRotateAdjacent", False, "RotatateAdjacentRight", 270)
+        Dim page = Open(host)
+        Find(Of NumericUpDown)(page, "txtAdjacentRotationLeft").UpButton()
+        Apply(page)
+        Assert.That(Stored(host).GetProperty("RotatateAdjacentRight"), [Is].EqualTo("270"))
+    End Sub
+
+    <Test>
     Public Sub AColourChosenForTheGreyMaskSymbolIsKept()
         Dim host As New TestHost("a", 1)
         host.Attach("Version", 8)
