@@ -48,6 +48,9 @@ Friend Class DefinitionQueryProperties
     Private Sub frmDefinitionQueryProperties_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         ' set for initializing
         m_bInitializing = True
+        ' The dialog works on its own copy, so the resets in PopulateCombos never reach the
+        ' caller's set when the dialog is cancelled.
+        m_pDefinitionQueryProperties = CType(New ObjectCopy, IObjectCopy).Copy(m_pDefinitionQueryProperties)
 
         m_sLayerName = m_pDefinitionQueryProperties.GetProperty("LayerName")
         m_sFirstQueryLayerExpression = m_pDefinitionQueryProperties.GetProperty("FirstQueryLayerExpression")
@@ -196,22 +199,27 @@ Friend Class DefinitionQueryProperties
         End If
 
         ' Item 0 is always <None>, so a stored <None> always passes. A stored name that is no
-        ' longer present is reset to <None> so the Text assignments below select a real item.
+        ' longer present is reset to <None>, in the property set too, so the Text assignments
+        ' below select a real item and OK without an edit returns the reset.
         If Not (ExistsInComboBoxList(cmbField1, m_sFirstQueryLayerExpression)) Then
             MsgBox("Field '" & m_sFirstQueryLayerExpression & "' no longer exists in Layer '" & m_sLayerName & "'!", MsgBoxStyle.Critical, "Field Not Found!")
             m_sFirstQueryLayerExpression = "<None>"
+            m_pDefinitionQueryProperties.SetProperty("FirstQueryLayerExpression", m_sFirstQueryLayerExpression)
         End If
         If Not (ExistsInComboBoxList(cmbField2, m_sSecondQueryLayerExpression)) Then
             MsgBox("Field '" & m_sSecondQueryLayerExpression & "' no longer exists in Layer '" & m_sLayerName & "'!", MsgBoxStyle.Critical, "Field Not Found!")
             m_sSecondQueryLayerExpression = "<None>"
+            m_pDefinitionQueryProperties.SetProperty("SecondQueryLayerExpression", m_sSecondQueryLayerExpression)
         End If
         If Not (ExistsInComboBoxList(cmbIndexField1, m_sFirstQueryIndexLayerExpression)) Then
             MsgBox("Field '" & m_sFirstQueryIndexLayerExpression & "' no longer exists in Map Series Index Layer '" & m_pIndexLayer.Name & "'!", MsgBoxStyle.Critical, "Field Not Found!")
             m_sFirstQueryIndexLayerExpression = "<None>"
+            m_pDefinitionQueryProperties.SetProperty("FirstQueryIndexLayerExpression", m_sFirstQueryIndexLayerExpression)
         End If
         If Not (ExistsInComboBoxList(cmbIndexField2, m_sSecondQueryIndexLayerExpression)) Then
             MsgBox("Field '" & m_sSecondQueryIndexLayerExpression & "' no longer exists in Map Series Index Layer '" & m_pIndexLayer.Name & "'!", MsgBoxStyle.Critical, "Field Not Found!")
             m_sSecondQueryIndexLayerExpression = "<None>"
+            m_pDefinitionQueryProperties.SetProperty("SecondQueryIndexLayerExpression", m_sSecondQueryIndexLayerExpression)
         End If
 
         ' Setting Text on a drop-down list selects the matching item; an operator or And/Or value

@@ -745,6 +745,8 @@ Partial Public Class GarleRenManager
                         pFeature = pFCursor.NextFeature
                     Loop
                 End If
+                ' Features with an empty shape got no entry, so the count is the number of entries.
+                m_lPageCount = m_pPageFeatures.Count
                 ' The count, the time and the collection are written together. This is what the
                 ' cache check above reads on the next call within ten minutes.
                 MapSeriesProperties.SetProperty("IsPageCountCurrent", True)

@@ -192,7 +192,7 @@ Partial Public Class GarleRenManager
         End If
         ' Pages run from 1 to m_lPageCount. The number is used as a string key into
         ' m_pPageFeatures.
-        If (lPageNumber < 0) Or (lPageNumber > m_lPageCount) Then
+        If (lPageNumber < 1) Or (lPageNumber > m_lPageCount) Then
             Err.Raise(vbObjectError + 513, "GarleRenManager.GetPageFeature", "Page number out of range.")
         End If
 
@@ -696,7 +696,7 @@ Partial Public Class GarleRenManager
                     vQueryValue = pFeature.Value(lIndex)
                     i = pQueryFC.FindField(sSecondLayerExpression)
                     If i <> -1 Then
-
+                        bAddFeature = False
                         Select Case pQueryFC.Fields.Field(i).Type
                             Case ESRI.ArcGIS.Geodatabase.esriFieldType.esriFieldTypeString
                                 bAddFeature = False

@@ -520,58 +520,61 @@ Partial Friend Module General_Functions
         ' GDI drawing on this handle shows in the bitmap only after ReleaseHdc, so the handle must
         ' be released before the image is used.
         dibHandle = graphics.GetHdc
+        Try
 
-        ' Just to initialize
-        Dim symShape As IGeometry
-        symShape = Nothing
+            ' Just to initialize
+            Dim symShape As IGeometry
+            symShape = Nothing
 
-        Dim margin As Integer
-        margin = 0
+            Dim margin As Integer
+            margin = 0
 
-        If dibHandle <> IntPtr.Zero Then
-            ' Create the extent for the symbol
-            Dim env As IEnvelope
-            env = New Envelope
+            If dibHandle <> IntPtr.Zero Then
+                ' Create the extent for the symbol
+                Dim env As IEnvelope
+                env = New Envelope
 
-            If TypeOf symbol Is IMarkerSymbol Then
+                If TypeOf symbol Is IMarkerSymbol Then
 
-                ' PutCoords takes xmin, ymin, xmax, ymax, so this box covers y from height / 2 to
-                ' height. With width 32, height 16 and margin 0 it spans (0,8) to (32,16). A
-                ' marker then sits at its centre (16,12), and a line or text symbol runs along y =
-                ' 8.
-                env.PutCoords(margin, (height - margin) / 2, width - margin, height - margin)
+                    ' PutCoords takes xmin, ymin, xmax, ymax, so this box covers y from height / 2 to
+                    ' height. With width 32, height 16 and margin 0 it spans (0,8) to (32,16). A
+                    ' marker then sits at its centre (16,12), and a line or text symbol runs along y =
+                    ' 8.
+                    env.PutCoords(margin, (height - margin) / 2, width - margin, height - margin)
 
-            ElseIf TypeOf symbol Is ITextSymbol Then
+                ElseIf TypeOf symbol Is ITextSymbol Then
 
-                env.PutCoords(margin, (height - margin) / 2, width - margin, height - margin)
+                    env.PutCoords(margin, (height - margin) / 2, width - margin, height - margin)
 
-            ElseIf TypeOf symbol Is ILineSymbol Or _
-                     TypeOf symbol Is ITextSymbol Then
+                ElseIf TypeOf symbol Is ILineSymbol Or _
+                         TypeOf symbol Is ITextSymbol Then
 
-                env.PutCoords(margin, (height - margin) / 2, width - margin, height - margin)
+                    env.PutCoords(margin, (height - margin) / 2, width - margin, height - margin)
 
-            Else
-                env.PutCoords(margin, margin, width - margin, height - margin)
+                Else
+                    env.PutCoords(margin, margin, width - margin, height - margin)
+                End If
+
+                ' Setup transformation
+                Dim transformation As ESRI.ArcGIS.Geometry.ITransformation = CreateTransFromDC(dibHandle.ToInt32, width, height)
+
+                symShape = CreateSymShape(symbol, env)
+
+                If Not transformation Is Nothing And Not symShape Is Nothing Then
+                    ' The symbol draws only between SetupDC and ResetDC. ResetDC hands the device
+                    ' context back before ReleaseHdc below.
+                    symbol.SetupDC(dibHandle.ToInt32, transformation)
+                    symbol.Draw(symShape)
+                    symbol.ResetDC()
+                Else
+                    Err.Raise(vbObjectError + 7008, "basDrawSymbol.DrawToDC", "Could not create required Transformation or Geometry for this draw operation.")
+                End If
             End If
-
-            ' Setup transformation
-            Dim transformation As ESRI.ArcGIS.Geometry.ITransformation = CreateTransFromDC(dibHandle.ToInt32, width, height)
-
-            symShape = CreateSymShape(symbol, env)
-
-            If Not transformation Is Nothing And Not symShape Is Nothing Then
-                ' The symbol draws only between SetupDC and ResetDC. ResetDC hands the device
-                ' context back before ReleaseHdc below.
-                symbol.SetupDC(dibHandle.ToInt32, transformation)
-                symbol.Draw(symShape)
-                symbol.ResetDC()
-            Else
-                Err.Raise(vbObjectError + 7008, "basDrawSymbol.DrawToDC", "Could not create required Transformation or Geometry for this draw operation.")
-            End If
-        End If
-
-        graphics.ReleaseHdc(dibHandle)
-        graphics.Dispose()
+        Finally
+            ' The handle and the graphics are released even when the drawing fails.
+            graphics.ReleaseHdc(dibHandle)
+            graphics.Dispose()
+        End Try
 
         ImageFromSymbol = bitmap
 

@@ -33,7 +33,7 @@ Imports ESRI.ArcGIS.Carto
             'Set flags and properties defined in this class
             m_bVisible = True
             ' The level is stored as 0–100, while the display filter works on 0–255. The filter's
-            ' own level is set in the Transparency setters and in Load, not here.
+            ' own level is set from it below, and again in the Transparency setters and in Load.
             m_iTransparency = 50
             m_iScale = 200
             Dim pGrayColor As IGrayColor = New GrayColor
@@ -43,6 +43,7 @@ Imports ESRI.ArcGIS.Carto
             m_pMaskSymbol = pFillSymbol
             ' If anything above throws, the Catch only traces, and later fields may stay Nothing.
             m_pDisplayFilter = New TransparencyDisplayFilterClass
+            m_pDisplayFilter.Transparency = 255 - m_iTransparency * 255 / (100)
         Catch ex As Exception
             Trace.WriteLine(ex.Message)
         End Try
@@ -84,6 +85,8 @@ Imports ESRI.ArcGIS.Carto
             ' The constructor sets no shape, so one must come from IMaskLayer.Shape or Load before
             ' the layer is drawn.
             Display.DrawPolygon(m_pMaskShape)
+            ' The display is shared, so the filter is taken off again for what draws next.
+            Display.Filter = Nothing
         End If
     End Sub
 

@@ -30,9 +30,8 @@ Partial Public Class MapSeriesPropertyPage
             Dim bClipping As Boolean
             bClipping = m_MapSeriesProperties.GetProperty("ClipFrame")
 
-            ' Clipping is cleared only when it was on at load time and is now off; turning it on,
-            ' or leaving it on, changes nothing here. The comparison is always against the value
-            ' read in SetObjects.
+            ' Clipping is cleared only when it was on at load time or at the last Apply and is
+            ' now off; turning it on, or leaving it on, changes nothing here.
             If m_bWasClipping = True And bClipping = False Then
                 ' Both the clip geometry and the clip type are reset, so the map is drawn
                 ' unclipped.
@@ -41,6 +40,7 @@ Partial Public Class MapSeriesPropertyPage
                 MapClipOptions = m_MapFrame.Map
                 MapClipOptions.ClipType = esriMapClipType.esriMapClipNone
             End If
+            m_bWasClipping = bClipping
 
             Dim t As Type
             Dim obj1 As Object

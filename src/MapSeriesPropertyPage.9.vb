@@ -429,6 +429,8 @@ Partial Public Class MapSeriesPropertyPage
             m_pIndexLayer = General_Functions.FindFeatureLayer(m_sIndexLayerName, m_MapFrame.Map)
             If m_pIndexLayer Is Nothing Then
                 MsgBox("Index Layer no longer exists in Data Frame!", MsgBoxStyle.Critical, "Index Not Found!")
+                ' As on load, a missing layer counts as no index layer, so no fields are read.
+                m_sIndexLayerName = "<None>"
             End If
         End If
         m_sIndexFieldName = "<None>"
@@ -437,6 +439,7 @@ Partial Public Class MapSeriesPropertyPage
         m_sReferenceScaleFieldName = "<None>"
         m_sPageNameFieldName = "<None>"
         m_sCoordianteSystemField = "<None>"
+        m_sGridFieldName = "<None>"
         ' Extent type 2 goes back to 0 whenever the scale field is cleared, matching the reset in
         ' PopulateFieldCombos. Other extent types are kept.
         If m_lExtentType = 2 Then m_lExtentType = 0

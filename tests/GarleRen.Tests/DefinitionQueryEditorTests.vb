@@ -88,15 +88,20 @@ Public Class DefinitionQueryEditorTests
     Public Sub MissingLayerAndFieldsAreReportedAndReset()
         Dim h = Host()
         Dim field1 As String = Nothing, indexField As String = Nothing, shown As List(Of String) = Nothing
-        Edit(h, New FENDEVEXDefinitionQueryEditor, TestHost.QueryProperties("Gone", "FirstQueryLayerExpression", "ZONE", "SecondQueryIndexLayerExpression", "OLDNAME"), "Gone",
+        Dim editor As New FENDEVEXDefinitionQueryEditor
+        Dim given = TestHost.QueryProperties("Gone", "FirstQueryLayerExpression", "ZONE", "SecondQueryIndexLayerExpression", "OLDNAME")
+        Edit(h, editor, given, "Gone",
              Sub(f)
                  field1 = Find(Of ComboBox)(f, "cmbField1").Text
                  indexField = Find(Of ComboBox)(f, "cmbIndexField2").Text
-                 Find(Of Button)(f, "cmdCancel").PerformClick()
+                 Find(Of Button)(f, "cmdOK").PerformClick()
              End Sub, shown)
         Assert.That(shown.Where(Function(s) s.Contains("no longer exists")).Count(), [Is].EqualTo(3))
         Assert.That(shown.First(), Does.Contain("'Gone' no longer exists"))
         Assert.That({field1, indexField}, [Is].EqualTo({"<None>", "<None>"}))
+        Dim p = editor.DefinitionQueryProperties
+        Assert.That({p.GetProperty("FirstQueryLayerExpression"), p.GetProperty("SecondQueryIndexLayerExpression")}, [Is].EqualTo({"<None>", "<None>"}), "OK without an edit returns the reset")
+        Assert.That(given.GetProperty("FirstQueryLayerExpression"), [Is].EqualTo("ZONE"), "the caller's own set is left as given")
     End Sub
 
     <Test>

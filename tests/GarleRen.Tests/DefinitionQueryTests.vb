@@ -47,6 +47,10 @@ Public Class DefinitionQueryTests
                       "AdditionalExpression", "NUM < 9")
         Assert.That(layer.DefinitionExpression, [Is].EqualTo("ZONE = 'O''Neil' OR NUM > 1 AND (NUM < 9)"))
         Assert.That(layer.Search(Nothing, False).NextFeature.OID, [Is].EqualTo(0), "the stored where clause evaluates")
+        CType(layer.FeatureClass, FeatureClass).AddField("SURVEYED", esriFieldType.esriFieldTypeDate)
+        DrawWithQuery(host, "Parcels", True, "FirstQueryLayerExpression", "NUM", "FirstQueryIndexLayerExpression", "PAGENUM",
+                      "SecondQueryLayerExpression", "SURVEYED", "SecondQueryIndexLayerExpression", "NAME")
+        Assert.That(layer.DefinitionExpression, [Is].EqualTo("NUM = 1 AND SURVEYED = 'O''Neil'"), "a second clause of another type is quoted")
     End Sub
 
     <Test>

@@ -83,6 +83,10 @@ Public Class MaskTests
     Public Sub MaskLayerDrawsWithoutFilterAtTransparencyZero()
         Dim layer As IMaskLayer = New MapSeriesFrameMaskLayerClass
         layer.Shape = TestHost.Square(0, 0, 10)
+        Dim fresh As New RecordingDisplay()
+        CType(layer, MapSeriesFrameMaskLayerClass).Draw(esriDrawPhase.esriDPGeography, fresh, Nothing)
+        Assert.That(CType(fresh.Record.Single().Filter, ITransparencyDisplayFilter).Transparency, [Is].EqualTo(128), "a new layer draws at its 50 percent")
+        Assert.That(fresh.Filter, [Is].Null, "the filter is taken off the shared display")
         layer.Transparency = 0
         Dim display As New RecordingDisplay()
         CType(layer, MapSeriesFrameMaskLayerClass).Draw(esriDrawPhase.esriDPGeography, display, Nothing)

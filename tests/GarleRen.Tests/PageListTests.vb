@@ -45,7 +45,7 @@ Public Class PageListTests
         host.Index.AddFeature(New ESRI.ArcGIS.Geometry.Polygon, "d", 2)
         host.Attach("SortIndex", True, "IndexFieldName", "PAGENUM")
         host.Manager.SetMapFrame(host.Frame)
-        Assert.That(host.Manager.PageCount, [Is].EqualTo(3))
+        Assert.That(host.Manager.PageCount, [Is].EqualTo(2), "the empty shape gets no page and is not counted")
         Assert.That(host.Manager.GetPageFeature(1).OID, [Is].EqualTo(2))
         Assert.That(host.Manager.GetPageFeature(2).OID, [Is].EqualTo(0))
         host.Attach()

@@ -193,6 +193,11 @@ Public Class PropertyPageTests
         Apply(page)
         Dim s = Stored(host)
         Assert.That({s.GetProperty("IndexLayerName"), s.GetProperty("PageNameFieldName"), s.GetProperty("RotateFieldName")}, [Is].EqualTo({"Other", "<None>", "<None>"}))
+        Find(Of ComboBox)(page, "cmbIndexLayer").SelectedItem = "<None>"
+        host.Map.DeleteLayer(host.Map.Layer(0))
+        Dim shown = TestHost.ClosingDialogs(Sub() Find(Of ComboBox)(page, "cmbIndexLayer").SelectedItem = "Other")
+        Assert.That(shown.Single(), Does.Contain("Index Layer no longer exists"), "a layer gone from the map is reported, not read")
+        Assert.That(Find(Of ComboBox)(page, "cmbPageNameField").Items.Count, [Is].EqualTo(1))
     End Sub
 
     <Test>
