@@ -1,4 +1,4 @@
-' Job 4: labels for the pages around the drawn page.
+' Tests of labels for the pages around the drawn page.
 Imports NUnit.Framework
 Imports ESRI.ArcGIS.Carto
 Imports ESRI.ArcGIS.Geodatabase

@@ -1,4 +1,4 @@
-' Job 8: the definition query editor and its dialog.
+' Tests of the definition query editor and its dialog.
 Imports System.Windows.Forms
 Imports NUnit.Framework
 Imports ESRI.ArcGIS.Carto

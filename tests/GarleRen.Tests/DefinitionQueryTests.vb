@@ -1,4 +1,4 @@
-' Job 5: per-page definition queries on other layers.
+' Tests of per-page definition queries on other layers.
 Imports NUnit.Framework
 Imports ESRI.ArcGIS.Carto
 Imports ESRI.ArcGIS.esriSystem

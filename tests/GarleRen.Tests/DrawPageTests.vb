@@ -1,4 +1,4 @@
-' Job 3: drawing a page (extent, scale, rotation, reference scale, grids, coordinate system).
+' Tests of drawing a page (extent, scale, rotation, reference scale, grids, coordinate system).
 Imports NUnit.Framework
 Imports ESRI.ArcGIS.Carto
 Imports ESRI.ArcGIS.Geodatabase

@@ -1,4 +1,4 @@
-' Job 6: clipping and masking a page, and the mask layer itself.
+' Tests of clipping and masking a page, and the mask layer itself.
 Imports NUnit.Framework
 Imports ESRI.ArcGIS.Carto
 Imports ESRI.ArcGIS.Display

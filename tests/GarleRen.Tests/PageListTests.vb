@@ -1,4 +1,4 @@
-' Job 2: loading a series and listing its pages.
+' Tests of loading a series and listing its pages.
 Imports NUnit.Framework
 Imports ESRI.ArcGIS.esriSystem
 

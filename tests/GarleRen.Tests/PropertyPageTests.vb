@@ -1,4 +1,4 @@
-' Job 7: the Map Series property page in the host's property sheet. The licence stand-in keeps
+' Tests of the Map Series property page in the host's property sheet. The licence stand-in keeps
 ' the tabs disabled, so the tests set the controls from code, as a caller behind it would.
 Imports System.Windows.Forms
 Imports NUnit.Framework

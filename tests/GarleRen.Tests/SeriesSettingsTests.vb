@@ -1,4 +1,4 @@
-' Job 1: series settings on a map frame.
+' Tests of series settings on a map frame.
 Imports NUnit.Framework
 Imports ESRI.ArcGIS.Geodatabase
 Imports ESRI.ArcGIS.Carto
