@@ -605,14 +605,12 @@ Partial Public Class MapSeriesPropertyPage
     ''' </summary>
     Private Sub cmdSampleMacro_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSampleMacro.Click
 
-        Dim aAppRef As Object
-        Dim pAppRef As IApplication
+        Dim pApp As IApplication
         Dim pVBA As IVbaApplication
         Dim sCode As String
 
-        aAppRef = CreateObject("esriFramework.AppRef")
-        pAppRef = CType(aAppRef, IApplication)
-        pVBA = pAppRef
+        pApp = CType(CreateObject("esriFramework.AppRef"), IApplication)
+        pVBA = pApp
 
         ' The module is always named Module1 in "Project"; the sample is inserted into it.
         pVBA.CreateCodeModule("Project", "Module1")

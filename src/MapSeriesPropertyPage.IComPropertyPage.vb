@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports ESRI.ArcGIS.System
 Imports ESRI.ArcGIS.Geometry
 Imports ESRI.ArcGIS.Carto
 Imports ESRI.ArcGIS.Framework
@@ -20,9 +19,7 @@ Partial Public Class MapSeriesPropertyPage
             ' the next Apply.
             pProps = pObjCopy.Copy(m_MapSeriesProperties)
 
-            Dim obj As Object
-
-            obj = GarleRen.SetSeriesProperties(m_MapFrame, pProps)
+            General_Functions.SetSeriesProperties(m_MapFrame, pProps)
 
             Dim pMapSeriesManager As GarleRenManager
             pMapSeriesManager = New GarleRenManager
@@ -36,17 +33,14 @@ Partial Public Class MapSeriesPropertyPage
                 ' Both the clip geometry and the clip type are reset, so the map is drawn
                 ' unclipped.
                 m_MapFrame.Map.ClipGeometry = Nothing
-                Dim MapClipOptions As IMapClipOptions
-                MapClipOptions = m_MapFrame.Map
-                MapClipOptions.ClipType = esriMapClipType.esriMapClipNone
+                Dim pMapClipOptions As IMapClipOptions
+                pMapClipOptions = m_MapFrame.Map
+                pMapClipOptions.ClipType = esriMapClipType.esriMapClipNone
             End If
             m_bWasClipping = bClipping
 
-            Dim t As Type
-            Dim obj1 As Object
-            obj1 = CreateObject("esriFramework.AppRef")
             Dim pApp As IApplication
-            pApp = CType(obj1, IApplication)
+            pApp = CType(CreateObject("esriFramework.AppRef"), IApplication)
             Dim pUID As ESRI.ArcGIS.esriSystem.IUID
             pUID = New ESRI.ArcGIS.esriSystem.UIDClass
 
@@ -163,11 +157,11 @@ Partial Public Class MapSeriesPropertyPage
 
                 ' Only frames that already carry series properties are taken. If several qualify,
                 ' the last one in the set wins.
-                If GarleRen.HasMapSeriesProperties(obj) = True Then
+                If General_Functions.HasMapSeriesProperties(obj) = True Then
 
 
                     m_MapFrame = CType(obj, IMapFrame)
-                    Dim pPS As ESRI.ArcGIS.esriSystem.IPropertySet = GarleRen.GetSeriesProperties(obj)
+                    Dim pPS As ESRI.ArcGIS.esriSystem.IPropertySet = General_Functions.GetSeriesProperties(obj)
                     'make a copy of the properties
                     Dim pOC As ESRI.ArcGIS.esriSystem.IObjectCopy = New ESRI.ArcGIS.esriSystem.ObjectCopyClass
                     ' Edits go to this copy and reach the frame only through Apply.

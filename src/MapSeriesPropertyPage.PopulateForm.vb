@@ -458,28 +458,28 @@ Partial Public Class MapSeriesPropertyPage
         '   DEFINITION QUERY LAYERS (IMPLIED BY DEFAULT)
         '****************************************************************************************
         'Add the layers to list
-        Dim vIndex As Object
+        Dim vNames As Object
         Dim vValue As Object
         ' GetAllProperties fills two parallel arrays of names and values. They are indexed
         ' late-bound, which depends on Option Strict Off. With no properties the loop below does
         ' not run.
-        m_pDefinitionQueryLayers.GetAllProperties(vIndex, vValue)
+        m_pDefinitionQueryLayers.GetAllProperties(vNames, vValue)
         tvwDefinitionQueryLayers.Nodes.Clear()
         Dim lLoop As Integer
         For lLoop = 0 To m_pDefinitionQueryLayers.Count - 1
             ' The property name becomes the node key, and therefore TreeNode.Name. The status
             ' lookup below depends on this, since it reads m_pDefinitionQueryStatus by the same
             ' name.
-            tvwDefinitionQueryLayers.Nodes.Add(CStr(vIndex(lLoop)), CStr(vValue(lLoop) & "   "))
+            tvwDefinitionQueryLayers.Nodes.Add(CStr(vNames(lLoop)), CStr(vValue(lLoop) & "   "))
         Next lLoop
 
         'Add the status of the Implied query for each layer
-        Dim vActiveHandler As Collection
-        vActiveHandler = MakeNodeCollection(tvwDefinitionQueryLayers.Nodes)
+        Dim colNodes As Collection
+        colNodes = MakeNodeCollection(tvwDefinitionQueryLayers.Nodes)
         Dim oChild As TreeNode
         ' A VB Collection is 1-based, so the loop runs from 1 to Count.
-        For lLoop = 1 To vActiveHandler.Count
-            oChild = CType(vActiveHandler.Item(lLoop), TreeNode)
+        For lLoop = 1 To colNodes.Count
+            oChild = CType(colNodes.Item(lLoop), TreeNode)
             oChild.Checked = CBool(m_pDefinitionQueryStatus.GetProperty(oChild.Name))
         Next
 

@@ -15,7 +15,7 @@ Imports ESRI.ArcGIS.Display
 
 Imports ESRI.ArcGIS.Carto
 
-    Partial Public Class MapSeriesPropertyPage
+Partial Public Class MapSeriesPropertyPage
     Inherits System.Windows.Forms.UserControl
     Implements IComPropertyPage
 

@@ -17,8 +17,6 @@ Partial Public Class MapSeriesPropertyPage
     Inherits System.Windows.Forms.UserControl
     Implements IComPropertyPage
 
-    ' Methods
-
     Private Sub SetupForActivation()
         ' Loads the stored map series settings into the page's fields, fills defaults for every
         ' setting the stored Version predates, then fills the form and sets whether it can be

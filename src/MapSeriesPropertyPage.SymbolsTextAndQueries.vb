@@ -336,7 +336,7 @@ Partial Public Class MapSeriesPropertyPage
         Dim pPropertySet As IPropertySet
         Dim pNode As TreeNode
         Dim pNodes As Collection
-        Dim pDefinitionQueryObject As IObjectCopy
+        Dim pObjectCopy As IObjectCopy
         ' "<None>" is the editor's marker for no layer chosen. It is passed in as the starting
         ' layer and checked again on return, so a query is never stored under that name.
         Dim sLayerName As String = "<None>"
@@ -360,10 +360,10 @@ Partial Public Class MapSeriesPropertyPage
                     ' enabled.
                     m_pDefinitionQueryLayers.SetProperty(sLayerName, sLayerName)
                     m_pDefinitionQueryStatus.SetProperty(sLayerName, True)
-                    pDefinitionQueryObject = New ObjectCopy
+                    pObjectCopy = New ObjectCopy
                     ' A copy is stored so the stored set does not share an object with the editor
                     ' form.
-                    pPropertySet = pDefinitionQueryObject.Copy(frmDefinitionQuery.DefinitionQueryProperties)
+                    pPropertySet = pObjectCopy.Copy(frmDefinitionQuery.DefinitionQueryProperties)
                     m_pDefinitionQueryProperties.SetProperty(sLayerName, pPropertySet)
 
                     Dim pNames As Object
@@ -552,7 +552,7 @@ Partial Public Class MapSeriesPropertyPage
         Dim bEdited As Boolean
         Dim frmDefinitionQuery As FENDEVEXDefinitionQueryEditor
         Dim pPropertySet As IPropertySet
-        Dim pDefinitionQueryObject As IObjectCopy
+        Dim pObjectCopy As IObjectCopy
         Dim sLayerName As String
         Dim iCurrentIndex As Integer
 
@@ -568,9 +568,9 @@ Partial Public Class MapSeriesPropertyPage
 
         ' Get a copy of the property set that stores
         ' information about that layers definition query
-        pDefinitionQueryObject = New ObjectCopy
+        pObjectCopy = New ObjectCopy
         ' The editor gets a copy, so cancelling the dialog leaves the stored query unchanged.
-        pPropertySet = pDefinitionQueryObject.Copy(m_pDefinitionQueryProperties.GetProperty(sLayerName))
+        pPropertySet = pObjectCopy.Copy(m_pDefinitionQueryProperties.GetProperty(sLayerName))
 
         ' Create the instance of the definition query
         ' editor form and use it to edit the definition
@@ -591,10 +591,10 @@ Partial Public Class MapSeriesPropertyPage
                     m_pDefinitionQueryLayers.SetProperty(sLayerName, sLayerName)
 
                     ' Writes the Definition Query name to the property control
-                    pDefinitionQueryObject = New ObjectCopy
+                    pObjectCopy = New ObjectCopy
                     ' The stored query is replaced with a copy of the editor's result, under the
                     ' layer name the editor returned.
-                    pPropertySet = pDefinitionQueryObject.Copy(frmDefinitionQuery.DefinitionQueryProperties)
+                    pPropertySet = pObjectCopy.Copy(frmDefinitionQuery.DefinitionQueryProperties)
                     m_pDefinitionQueryProperties.SetProperty(sLayerName, pPropertySet)
 
                     Dim pNames As Object
@@ -651,17 +651,15 @@ Partial Public Class MapSeriesPropertyPage
     ''' </summary>
     Private Sub DefinitionQueryDescription()
         Dim pProperties As IPropertySet
-        Dim pDefinitionQueryObject As IObjectCopy
-        Dim sQueryLayerName As String
-        Dim sIndexLayerName As String
+        Dim pObjectCopy As IObjectCopy
+        Dim sFirstQueryLayerExpression As String
+        Dim sFirstQueryIndexLayerExpression As String
         Dim sQueryExpressionOperator As String
-        Dim sSecondQueryLayerName As String
-        Dim sSecondQueryIndexLayerName As String
+        Dim sSecondQueryLayerExpression As String
+        Dim sSecondQueryIndexLayerExpression As String
         Dim sSecondQueryExpressionOperator As String
         Dim sTwoQueryAndOr As String
         Dim sAdditionalExpression As String
-        Dim bRefreshAdvancedLegendLabel As Boolean
-        Dim bApplyToAllLayersWithName As Boolean
         Dim sExpression As String
         Dim sLayerName As String
 
@@ -673,25 +671,22 @@ Partial Public Class MapSeriesPropertyPage
         ' Get a copy of the property set that stores
         ' information about that layers definition query
         sLayerName = tvwDefinitionQueryLayers.SelectedNode.Name
-        pDefinitionQueryObject = New ObjectCopy
+        pObjectCopy = New ObjectCopy
         ' The summary reads from a copy, so nothing here can alter the stored query.
-        pProperties = pDefinitionQueryObject.Copy(m_pDefinitionQueryProperties.GetProperty(sLayerName))
+        pProperties = pObjectCopy.Copy(m_pDefinitionQueryProperties.GetProperty(sLayerName))
 
         ' Get the property data from the temp. property set
-        sQueryLayerName = pProperties.GetProperty("FirstQueryLayerExpression")
-        sIndexLayerName = pProperties.GetProperty("FirstQueryIndexLayerExpression")
+        sFirstQueryLayerExpression = pProperties.GetProperty("FirstQueryLayerExpression")
+        sFirstQueryIndexLayerExpression = pProperties.GetProperty("FirstQueryIndexLayerExpression")
         sQueryExpressionOperator = pProperties.GetProperty("FirstQueryExpressionOperator")
-        sSecondQueryLayerName = pProperties.GetProperty("SecondQueryLayerExpression")
-        sSecondQueryIndexLayerName = pProperties.GetProperty("SecondQueryIndexLayerExpression")
+        sSecondQueryLayerExpression = pProperties.GetProperty("SecondQueryLayerExpression")
+        sSecondQueryIndexLayerExpression = pProperties.GetProperty("SecondQueryIndexLayerExpression")
         sSecondQueryExpressionOperator = pProperties.GetProperty("SecondQueryExpressionOperator")
         sTwoQueryAndOr = pProperties.GetProperty("TwoQueryAndOr")
         sAdditionalExpression = pProperties.GetProperty("AdditionalExpression")
-        ' These two flags are read but not shown in the summary.
-        bRefreshAdvancedLegendLabel = pProperties.GetProperty("RefreshAdvancedLegendLabel")
-        bApplyToAllLayersWithName = pProperties.GetProperty("ApplyToAllLayersWithSameName")
 
         ' Make sure first property definitions are not "None"
-        If sQueryLayerName = "<None>" Or sIndexLayerName = "<None>" Then
+        If sFirstQueryLayerExpression = "<None>" Or sFirstQueryIndexLayerExpression = "<None>" Then
             sExpression = " This definition query is incomplete." & vbCrLf _
             & vbCrLf & "Click  'Edit Query...'  to modify defition query."
             lblDefinitionQueryDescription.Text = sExpression
@@ -701,15 +696,15 @@ Partial Public Class MapSeriesPropertyPage
         ' Build the first part of the definition query expression
         sExpression = "Select features from Layer: " & sLayerName & vbCrLf _
             & vbCrLf & "          Where" & vbCrLf & vbCrLf _
-            & sQueryLayerName & " (Layer)  " & sQueryExpressionOperator _
-            & "  " & sIndexLayerName & " (Index Layer)" & vbCrLf & vbCrLf
+            & sFirstQueryLayerExpression & " (Layer)  " & sQueryExpressionOperator _
+            & "  " & sFirstQueryIndexLayerExpression & " (Index Layer)" & vbCrLf & vbCrLf
 
         ' Build the second part of the definition query expression
-        If sSecondQueryLayerName <> "<None>" And sSecondQueryIndexLayerName <> "<None>" Then
+        If sSecondQueryLayerExpression <> "<None>" And sSecondQueryIndexLayerExpression <> "<None>" Then
             sExpression = sExpression _
                 & "          " & sTwoQueryAndOr & vbCrLf & vbCrLf _
-                & sSecondQueryLayerName & " (Layer)  " & sSecondQueryExpressionOperator _
-                & "  " & sSecondQueryIndexLayerName & " (Index Layer)" & vbCrLf & vbCrLf
+                & sSecondQueryLayerExpression & " (Layer)  " & sSecondQueryExpressionOperator _
+                & "  " & sSecondQueryIndexLayerExpression & " (Index Layer)" & vbCrLf & vbCrLf
         End If
 
         ' Build the third part of the definition query expression

@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-Imports System.runtime.InteropServices
+Imports System.Runtime.InteropServices
 Imports ESRI.ArcGIS.ArcMapUI
 Imports ESRI.ArcGIS.Carto
 Imports ESRI.ArcGIS.CartoUI
@@ -282,31 +282,31 @@ Partial Public Class MapSeriesPropertyPage
         m_MapSeriesProperties.SetProperty("CoordianteSystemField", cmbCoordinateSystemField.Text)
         m_MapSeriesProperties.SetProperty("CoordianteSystemPath", txtCoordinateSystemPath.Text)
         m_MapSeriesProperties.SetProperty("CoordianteSystemExtension", txtCoordinateSystemExtension.Text)
-        Dim dblMIn As Double
+        Dim dblMin As Double
         Dim dblMax As Double
         Dim i As Integer, tnData As TreeNode, colNodes As Collection
-        Dim pPropArray As IPropertySet
-        Dim pPropArray2 As IPropertySet
-        Dim pPropOut As IPropertySet
-        pPropArray = New PropertySet
-        pPropArray2 = New PropertySet
+        Dim pQueryLayers As IPropertySet
+        Dim pQueryStatus As IPropertySet
+        Dim pQueryProperties As IPropertySet
+        pQueryLayers = New PropertySet
+        pQueryStatus = New PropertySet
         ' The tree is flattened and keyed by node Name. Two nodes with the same Name keep only the
         ' later node's text and checked state.
         colNodes = MakeNodeCollection(tvwDefinitionQueryLayers.Nodes)
         For i = 1 To colNodes.Count
             tnData = colNodes.Item(i)
-            pPropArray.SetProperty(tnData.Name, Trim(tnData.Text))
-            pPropArray2.SetProperty(tnData.Name, tnData.Checked)
+            pQueryLayers.SetProperty(tnData.Name, Trim(tnData.Text))
+            pQueryStatus.SetProperty(tnData.Name, tnData.Checked)
         Next i
         'Make a deep copy.
         Dim pObjCopy As IObjectCopy
         ' The deep copy keeps the saved settings from sharing the page's working definition-query
         ' set. Later edits on the page then cannot alter what was saved.
         pObjCopy = New ObjectCopy
-        pPropOut = pObjCopy.Copy(m_pDefinitionQueryProperties)
-        m_MapSeriesProperties.SetProperty("DefinitionQueryLayers", pPropArray)
-        m_MapSeriesProperties.SetProperty("DefinitionQueryStatus", pPropArray2)
-        m_MapSeriesProperties.SetProperty("DefinitionQueryProperties", pPropOut)
+        pQueryProperties = pObjCopy.Copy(m_pDefinitionQueryProperties)
+        m_MapSeriesProperties.SetProperty("DefinitionQueryLayers", pQueryLayers)
+        m_MapSeriesProperties.SetProperty("DefinitionQueryStatus", pQueryStatus)
+        m_MapSeriesProperties.SetProperty("DefinitionQueryProperties", pQueryProperties)
         Dim rounding As Double
         rounding = 0
         If (IsNumeric(txtRounding.Text)) Then
@@ -317,13 +317,13 @@ Partial Public Class MapSeriesPropertyPage
         End If
         m_MapSeriesProperties.SetProperty("Rounding", rounding)
 
-        dblMIn = 0
+        dblMin = 0
         If IsNumeric(txtMinimumScale.Text) Then
             ' Zero, negative or non-numeric input stores 0. Minimum and maximum are not checked
             ' against each other.
-            If txtMinimumScale.Text > 0 Then dblMIn = txtMinimumScale.Text
+            If txtMinimumScale.Text > 0 Then dblMin = txtMinimumScale.Text
         End If
-        m_MapSeriesProperties.SetProperty("ScaleMinimum", dblMIn)
+        m_MapSeriesProperties.SetProperty("ScaleMinimum", dblMin)
 
         dblMax = 0
         If IsNumeric(txtMaximumScale.Text) Then
