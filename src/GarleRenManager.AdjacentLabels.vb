@@ -14,11 +14,6 @@ Imports System.Windows.Forms
 #End If
 Partial Public Class GarleRenManager
 
-#Region "Class Member Variables" '=========================================================
-
-
-#End Region
-
     ''' <summary>
     ''' Creates the label for an adjacent map
     ''' </summary>
@@ -33,7 +28,6 @@ Partial Public Class GarleRenManager
         Dim dDTol As Double
         Dim pElemProps As IElementProperties
         Dim pElemProps2 As IElementProperties
-        Dim pElemR As IElement
         Dim pTransform As ITransform2D
         Dim dAngle As Double
         Dim nearestDistTop As Double
@@ -43,7 +37,7 @@ Partial Public Class GarleRenManager
         Dim nearestDistMapBoundsBase As Double
         Dim lMapBoundsNearestEdge As Short
         Dim line1 As IPolyline
-        Dim lineTop As ICurve
+        Dim pNearestEdge As ICurve
         Dim ptNearest As IPoint
         Dim pPtColl As IPointCollection
         Dim pPtCollTemp As IPointCollection
@@ -62,21 +56,19 @@ Partial Public Class GarleRenManager
         Dim pConstructPtTemp As IConstructPoint
         Dim pPtCollTemp2 As IPointCollection
         Dim pTopoOpTemp2 As ITopologicalOperator2
-        Dim pGraphics As IGraphicsContainer
         Dim pMapFrame As IMapFrame
         Dim pMapFrameElem As IElement
         Dim pLine As ILine
         Dim pLine1 As ILine
         Dim pLine2 As ILine
-        Dim bTopAdjacent As Boolean
+        Dim bTopLeftAdjacent As Boolean
         Dim bTopRightAdjacent As Boolean
         Dim bBottomRightAdjacent As Boolean
-        Dim bBottomAdjacent As Boolean
+        Dim bBottomLeftAdjacent As Boolean
         Dim iLabelSide As Short
-        Dim psrSpatialReference As ISpatialReference
-        Dim mmSpatialReference As ISpatialReference
+        Dim pLabelSpatialReference As ISpatialReference
+        Dim pMapSpatialReference As ISpatialReference
         Dim pGeo As IGeometry
-        Dim bl As Object
         Dim pActiveView As IActiveView
         Dim pFrameExt As IEnvelope
         Dim pProxOp As IProximityOperator
@@ -122,19 +114,18 @@ Partial Public Class GarleRenManager
 
         pArea = pGeometry.Envelope
         outpoint = pArea.Centroid
-        psrSpatialReference = pLabelFeat.Shape.SpatialReference
-        mmSpatialReference = pMap.SpatialReference
+        pLabelSpatialReference = pLabelFeat.Shape.SpatialReference
+        pMapSpatialReference = pMap.SpatialReference
         pGeo = outpoint
         ' The contact centroid is tagged with the neighbour's spatial reference and projected into
         ' the map's, so it can be compared with the view extent.
-        pGeo.SpatialReference = psrSpatialReference
-        pGeo.Project(mmSpatialReference)
+        pGeo.SpatialReference = pLabelSpatialReference
+        pGeo.Project(pMapSpatialReference)
         ptNearest = New Point
         pActiveView = pMap
         pFrameExt = pActiveView.Extent
         ptNearest.X = pFrameExt.XMin + ((pFrameExt.XMax - pFrameExt.XMin) / 2)
         ptNearest.Y = pFrameExt.YMin + ((pFrameExt.YMax - pFrameExt.YMin) / 2)
-        pGraphics = pActive
         pMapFrame = m_pMapFrame
         pMapFrameElem = pMapFrame
         mapBounds = pMapFrame.MapBounds
@@ -162,21 +153,20 @@ Partial Public Class GarleRenManager
 
         ' The first crossing point becomes the anchor for the corner test and the edge test.
         ptNearest = pPtCollTemp2.Point(0)
-        bTopAdjacent = False
+        bTopLeftAdjacent = False
         bTopRightAdjacent = False
         bBottomRightAdjacent = False
-        bBottomAdjacent = False
+        bBottomLeftAdjacent = False
         ' Tolerance for treating the crossing as a page corner. Example: a 20 x 10 bounds gives
         ' (20 + 10 / 2) / 100 = 0.25 map units.
         dDTol = (mapBounds.Width + mapBounds.Height / 2) / 100
-        ' Only one corner flag is set, checked in order UL, UR, LL, LR. bTopAdjacent means
-        ' upper-left and bBottomAdjacent means lower-left.
+        ' Only one corner flag is set, checked in order UL, UR, LL, LR.
         If IsWithinTolerance(ptNearest, mapBounds.UpperLeft, dDTol) Then
-            bTopAdjacent = True
+            bTopLeftAdjacent = True
         ElseIf IsWithinTolerance(ptNearest, mapBounds.UpperRight, dDTol) Then
             bTopRightAdjacent = True
         ElseIf IsWithinTolerance(ptNearest, mapBounds.LowerLeft, dDTol) Then
-            bBottomAdjacent = True
+            bBottomLeftAdjacent = True
         ElseIf IsWithinTolerance(ptNearest, mapBounds.LowerRight, dDTol) Then
             bBottomRightAdjacent = True
         End If
@@ -225,18 +215,18 @@ Partial Public Class GarleRenManager
             If Math.Round(distance, 3) < Math.Round(nearestDistMapBoundsBase, 3) Then
                 nearestDistMapBoundsBase = distance
                 lMapBoundsNearestEdge = lTemp
-                lineTop = pTempline
+                pNearestEdge = pTempline
             ElseIf Math.Round(distance, 3) = Math.Round(nearestDistMapBoundsBase, 3) Then
                 nearestDistMapBoundsBase = distance
                 lMapBoundsNearestEdge = lTemp
-                lineTop = pTempline
+                pNearestEdge = pTempline
                 If lTemp = 0 Or lTemp = 2 Then
                     If Math.Round(distance, 3) = Math.Round(nearestDistTop, 3) Then
                         lMapBoundsNearestEdge = 1
-                        lineTop = pLine1
+                        pNearestEdge = pLine1
                     ElseIf Math.Round(distance, 3) = Math.Round(nearestDistBottom, 3) Then
                         lMapBoundsNearestEdge = 3
-                        lineTop = pLine2
+                        pNearestEdge = pLine2
                     End If
                 End If
             End If
@@ -244,7 +234,7 @@ Partial Public Class GarleRenManager
         outpoint = New Point
         ' With asRatio True, dZDist is the crossing's position along the chosen edge as a fraction
         ' from 0 to 1, not a distance.
-        lineTop.QueryPointAndDistance(ESRI.ArcGIS.Geometry.esriSegmentExtension.esriNoExtension, ptNearest, True, _
+        pNearestEdge.QueryPointAndDistance(ESRI.ArcGIS.Geometry.esriSegmentExtension.esriNoExtension, ptNearest, True, _
         outpoint, dZDist, dDist, bLinePos)
         pConstructPtTemp = New Point
         pTempline = New Line
@@ -276,9 +266,9 @@ Partial Public Class GarleRenManager
         iLabelSide = 99
         Select Case lMapBoundsNearestEdge
             Case 0
-                If bTopAdjacent = True Then
+                If bTopLeftAdjacent = True Then
                     If m_bLabelLeft = True Then iLabelSide = 1
-                ElseIf bBottomAdjacent = True Then
+                ElseIf bBottomLeftAdjacent = True Then
                     If m_bLabelLeft = True Then iLabelSide = 3
                 End If
             Case 2
@@ -312,7 +302,7 @@ Partial Public Class GarleRenManager
                     ' At the upper-left corner, right alignment makes the text end at its anchor
                     ' and run left past the corner. Upper-right uses left alignment, the mirror
                     ' case.
-                    If bTopAdjacent = True Then
+                    If bTopLeftAdjacent = True Then
                         If m_bRotateAdjacentCorners = True Then
                             m_pTextSymbolTop.HorizontalAlignment = esriTextHorizontalAlignment.esriTHACenter
                         Else
@@ -342,7 +332,7 @@ Partial Public Class GarleRenManager
                     Else
                         m_pTextSymbolBottom.VerticalAlignment = esriTextVerticalAlignment.esriTVATop
                     End If
-                    If bBottomAdjacent = True Then
+                    If bBottomLeftAdjacent = True Then
                         If m_bRotateAdjacentCorners = True Then
                             m_pTextSymbolBottom.HorizontalAlignment = esriTextHorizontalAlignment.esriTHACenter
 
@@ -437,21 +427,20 @@ Partial Public Class GarleRenManager
         If m_bAutoRotateAdjacent = False And m_bRotateAdjacentCorners = True Then
             Select Case lMapBoundsNearestEdge
                 Case 1
-                    If bTopAdjacent = True Then
+                    If bTopLeftAdjacent = True Then
                         dAngle = (m_lRotatateAdjacentTop + 45) * (3.14159265358979 / 180)
                     ElseIf bTopRightAdjacent = True Then
                         dAngle = (m_lRotatateAdjacentTop - 45) * (3.14159265358979 / 180)
                     End If
                 Case 3
-                    If bBottomAdjacent = True Then
+                    If bBottomLeftAdjacent = True Then
                         dAngle = (m_lRotatateAdjacentBottom - 45) * (3.14159265358979 / 180)
                     ElseIf bBottomRightAdjacent = True Then
                         dAngle = (m_lRotatateAdjacentBottom + 45) * (3.14159265358979 / 180)
                     End If
             End Select
         End If
-        pElemR = m_pMapFrame
-        pElemProps = pElemR
+        pElemProps = m_pMapFrame
 
         pPropSet = pElemProps.CustomProperty
 
@@ -464,20 +453,20 @@ Partial Public Class GarleRenManager
         ' properties. Side-edge corners write nothing.
         Select Case lMapBoundsNearestEdge
             Case 1
-                If bTopAdjacent = True Then
+                If bTopLeftAdjacent = True Then
                     MapSeriesProperties.SetProperty("AdjacentTopLeft", sText)
-                    bl = General_Functions.SetSeriesProperties(m_pMapFrame, MapSeriesProperties)
+                    General_Functions.SetSeriesProperties(m_pMapFrame, MapSeriesProperties)
                 ElseIf bTopRightAdjacent = True Then
                     MapSeriesProperties.SetProperty("AdjacentTopRight", sText)
-                    bl = General_Functions.SetSeriesProperties(m_pMapFrame, MapSeriesProperties)
+                    General_Functions.SetSeriesProperties(m_pMapFrame, MapSeriesProperties)
                 End If
             Case 3
-                If bBottomAdjacent = True Then
+                If bBottomLeftAdjacent = True Then
                     MapSeriesProperties.SetProperty("AdjacentBottomLeft", sText)
-                    bl = General_Functions.SetSeriesProperties(m_pMapFrame, MapSeriesProperties)
+                    General_Functions.SetSeriesProperties(m_pMapFrame, MapSeriesProperties)
                 ElseIf bBottomRightAdjacent = True Then
                     MapSeriesProperties.SetProperty("AdjacentBottomRight", sText)
-                    bl = General_Functions.SetSeriesProperties(m_pMapFrame, MapSeriesProperties)
+                    General_Functions.SetSeriesProperties(m_pMapFrame, MapSeriesProperties)
                 End If
         End Select
 
@@ -490,15 +479,15 @@ Partial Public Class GarleRenManager
                 ' the edge by the same distance, away from the page.
                 pTransform.Move(-(m_dAdjacentDistanceLeft), 0)
                 pElemProps2.Name = "LEFT"
-                If bTopAdjacent = True Then
+                If bTopLeftAdjacent = True Then
                     pTransform.Move(0, m_dAdjacentDistanceLeft)
-                ElseIf bBottomAdjacent = True Then
+                ElseIf bBottomLeftAdjacent = True Then
                     pTransform.Move(0, -(m_dAdjacentDistanceLeft))
                 End If
             Case 1
                 pTransform.Move(0, m_dAdjacentDistanceTop)
                 pElemProps2.Name = "TOP"
-                If bTopAdjacent = True Then
+                If bTopLeftAdjacent = True Then
                     pTransform.Move(-(m_dAdjacentDistanceTop), 0)
                     pElemProps2.Name = pElemProps2.Name & "ISCORNER"
                 ElseIf bTopRightAdjacent = True Then
@@ -516,7 +505,7 @@ Partial Public Class GarleRenManager
             Case 3
                 pTransform.Move(0, -(m_dAdjacentDistanceBottom))
                 pElemProps2.Name = "BOTTOM"
-                If bBottomAdjacent = True Then
+                If bBottomLeftAdjacent = True Then
                     pTransform.Move(-(m_dAdjacentDistanceBottom), 0)
                     pElemProps2.Name = pElemProps2.Name & "ISCORNER"
                 ElseIf bBottomRightAdjacent = True Then
@@ -543,7 +532,6 @@ Partial Public Class GarleRenManager
         Dim AngleDeg As Double
         Dim AddangleDeg As Double
         Dim NewAngleRad As Double
-        Dim OriginAngle As Double
 
         pLine = New Line
         pLine.PutCoords(pCenterPt, pMidPt)
@@ -570,7 +558,6 @@ Partial Public Class GarleRenManager
             ' Negative angles are mapped to 0-360 before adding the page rotation. Example: -30
             ' becomes 330, and adding 45 gives 375, which wraps to 15.
             AngleDeg = pLine.Angle * (180 / 3.14159265358979)
-            OriginAngle = AngleDeg
             If AngleDeg < 0 Then
                 AngleDeg = (360 - (Math.Abs(AngleDeg)))
             End If

@@ -15,20 +15,8 @@ Imports FENDEVEXExpressions.FENDEVEXExpressions
 
 Partial Public Class GarleRenManager
 
-    'local variables
-#Region "Variable declarations"
-    'map series frame variables
-    'frame variables
-    'layer variables
-    'index feature tools tab variables
-    'adjacent pages tools tab variables
-    'mask tools tab variables
-    'advanced tools tab variables
-#End Region
-
     'private methods
     Private Sub DrawPage(ByRef PageNumber As Integer)
-        Dim pAppRef As Object
         Dim pApp As IApplication
         Dim pMxDoc As IMxDocument
         Dim pMap As IMap
@@ -67,12 +55,11 @@ Partial Public Class GarleRenManager
         Dim pMapFrameSpatialReference As ISpatialReference
         Dim pGeometry As IGeometry
         Dim pGraphicsCollection As Microsoft.VisualBasic.Collection
-        Dim iCount As Integer
+        Dim iCoordinateSystemFieldIndex As Integer
 
         'routine to draw each individual page in the map series
         'load existing application
-        pAppRef = CreateObject("esriFramework.AppRef")
-        pApp = CType(pAppRef, IApplication)
+        pApp = CType(CreateObject("esriFramework.AppRef"), IApplication)
         pMxDoc = CType(pApp.Document, IMxDocument)
 
         'verify existence of map frame
@@ -169,12 +156,12 @@ Partial Public Class GarleRenManager
 
         'update the coordinate system if required
         If m_bCoordianteSystemUpdate = True And m_sCoordianteSystemField <> "<None>" Then
-            iCount = pFeatureClass.FindField(m_sCoordianteSystemField)
-            If iCount <> -1 Then
+            iCoordinateSystemFieldIndex = pFeatureClass.FindField(m_sCoordianteSystemField)
+            If iCoordinateSystemFieldIndex <> -1 Then
                 ' A null value leaves the current coordinate system unchanged, and a null rotation
                 ' or scale below does the same.
-                If Not IsDBNull(m_pFeature.Value(iCount)) Then
-                    Call UpdateCoordinateSystem(pMap, CStr(m_pFeature.Value(iCount)), m_sCoordianteSystemPath, m_sCoordianteSystemExtension, m_bCoordianteSystemAddPath, m_bCoordianteSystemAddExtension)
+                If Not IsDBNull(m_pFeature.Value(iCoordinateSystemFieldIndex)) Then
+                    Call UpdateCoordinateSystem(pMap, CStr(m_pFeature.Value(iCoordinateSystemFieldIndex)), m_sCoordianteSystemPath, m_sCoordianteSystemExtension, m_bCoordianteSystemAddPath, m_bCoordianteSystemAddExtension)
                 End If
             End If
         End If

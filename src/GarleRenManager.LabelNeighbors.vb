@@ -19,11 +19,7 @@ Partial Public Class GarleRenManager
                                     ByVal PageNumber As Integer)
 
 
-        Dim i As Integer
-
         Dim CurrentFeatureID As Integer
-        Dim bLabelNS As Boolean
-        Dim bLabelEW As Boolean
 
         Dim elementpropertyname As String
 
@@ -73,8 +69,7 @@ Partial Public Class GarleRenManager
         MapSeriesProperties.SetProperty("AdjacentBottomRight", "")
 
 
-        Dim boolvar As Object
-        boolvar = SetSeriesProperties(m_pMapFrame, MapSeriesProperties)
+        SetSeriesProperties(m_pMapFrame, MapSeriesProperties)
 
         Dim pGeoFeatureLayer As IGeoFeatureLayer
         pGeoFeatureLayer = CType(pFeatureLayer, IGeoFeatureLayer)
@@ -88,8 +83,6 @@ Partial Public Class GarleRenManager
 
         Dim pFeatureCursor As IFeatureCursor
         Dim pNextFeature As IFeature
-        Dim bLabelLeft As Boolean
-        Dim bLabelRight As Boolean
 
         Dim pGraphicsContainer As IGraphicsContainer
 
@@ -106,7 +99,7 @@ Partial Public Class GarleRenManager
 
         Dim tempDef As String
 
-        Dim myTrans As ITopologicalOperator4
+        Dim pTopoOp As ITopologicalOperator4
 
         ' The layer's own definition query is kept, so hidden index features are never treated as
         ' neighbours.
@@ -137,10 +130,10 @@ Partial Public Class GarleRenManager
         pPoly = CType(m_pFeature.ShapeCopy, Polygon)
 
         If m_bExpandNeighborSearch Then
-            myTrans = CType(pPoly, ITopologicalOperator4)
+            pTopoOp = CType(pPoly, ITopologicalOperator4)
             ' The buffer distance is in the units of the shape's spatial reference. Enlarging the
             ' shape lets pages that are separated by a gap, rather than touching, still be found.
-            pPoly = CType(myTrans.Buffer(m_dNeighborSearchExpansion), Polygon)
+            pPoly = CType(pTopoOp.Buffer(m_dNeighborSearchExpansion), Polygon)
         End If
 
         pSpatialFilter.Geometry = pPoly
@@ -165,11 +158,6 @@ Partial Public Class GarleRenManager
         'Go through the features returned in the cursor that are not the current map field
         'Add some text elements for the adjacent fields
         pNextFeature = pFeatureCursor.NextFeature
-
-        bLabelNS = False
-        bLabelEW = False
-        bLabelLeft = False
-        bLabelRight = False
 
         'Cast the active view as the graphics container
         pGraphicsContainer = CType(pActiveView, IGraphicsContainer)
@@ -211,10 +199,8 @@ Partial Public Class GarleRenManager
 
         Do While Not pNextFeature Is Nothing
 
-            i = pNextFeature.OID
-
             ' The current page intersects itself. It is skipped by OID so it never labels itself.
-            If CurrentFeatureID <> i Then
+            If CurrentFeatureID <> pNextFeature.OID Then
                 NewPageNumber = GetPageNumber(pNextFeature)
 
                 aLabel = GetAdjacentLabelText(pNextFeature, PageNumber, NewPageNumber)
@@ -798,7 +784,7 @@ Partial Public Class GarleRenManager
         MapSeriesProperties.SetProperty("AdjacentRightBest", BestRightLabel)
 
 
-        boolvar = SetSeriesProperties(m_pMapFrame, MapSeriesProperties)
+        SetSeriesProperties(m_pMapFrame, MapSeriesProperties)
 
 
         'Unselect the elements

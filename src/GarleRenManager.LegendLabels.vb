@@ -31,7 +31,6 @@ Partial Public Class GarleRenManager
         Dim Labeled As Boolean
         Dim pFENDEVEXLabeler As FENDEVEXLegendLabeler.FENDEVEXLegendSymbolLabeler
         Dim boolResult As Boolean
-        Dim bOKtoLabel As Boolean
         Dim pLayer As ILayer
         Dim pV As Boolean
 
@@ -77,8 +76,8 @@ Partial Public Class GarleRenManager
             pFENDEVEXLabeler.ApplyDefinitionQuery = True
 
             With pFENDEVEXLabeler
-                boolResult = .VerifyExpression(pLayer, strLabelExpression, pV, pV)
-                bOKtoLabel = .MakeLabels(pLayer, strLabelExpression)
+                .VerifyExpression(pLayer, strLabelExpression, pV, pV)
+                .MakeLabels(pLayer, strLabelExpression)
                 boolResult = .SetLabels(pLayer)
             End With
 

@@ -21,7 +21,7 @@ Partial Public Class GarleRenManager
 
     Private Sub SetMapExtent( _
       ByRef pFeatLayer As IFeatureLayer, _
-            ByRef m_pFeature As IFeature, _
+            ByRef pPageFeature As IFeature, _
             ByRef pActiveView As IActiveView, _
             Optional ByVal Rounding As Double = 0, _
             Optional ByVal MinimumScale As Double = 0, _
@@ -36,11 +36,10 @@ Partial Public Class GarleRenManager
         Dim pEnv As IEnvelope
         Dim pGeom As IGeometry
         Dim pTransform As ITransform2D
-        Dim pBuffer As Double
+        Dim dExpandFactor As Double
         Dim lIndex As Integer
         Dim dMapScale As Double
         Dim dNewScale As Double
-        Dim dMarginDistance As Double
 
         pMap = pActiveView
 
@@ -55,7 +54,7 @@ Partial Public Class GarleRenManager
 
         ' ShapeCopy gives a separate geometry, so the projection and rotation below change
         ' only this copy and never the stored index feature.
-        pPoly = m_pFeature.ShapeCopy
+        pPoly = pPageFeature.ShapeCopy
         pSR = pPoly.SpatialReference
         pSRM = pMap.SpatialReference
         ' pGeom is the same object as pPoly seen through another interface, so Project changes
@@ -82,8 +81,8 @@ Partial Public Class GarleRenManager
                             ' A margin of 10 gives a factor of 1.1. Expand with asRatio True
                             ' then grows the width and height by 10 percent, so 1,000 map
                             ' units becomes 1,100 about the same centre.
-                            pBuffer = 1 + (m_dMarginDistance / 100)
-                            pEnv.Expand(pBuffer, pBuffer, True)
+                            dExpandFactor = 1 + (m_dMarginDistance / 100)
+                            pEnv.Expand(dExpandFactor, dExpandFactor, True)
                         Case "Map Units"
                             ' With asRatio False the margin is a distance in map units, not a
                             ' ratio. Any margin type other than these two leaves the envelope
@@ -131,8 +130,8 @@ Partial Public Class GarleRenManager
                 ' or null, the page stays at the feature's envelope.
                 lIndex = pFC.FindField(m_sScaleFieldName)
                 If (lIndex <> -1) Then
-                    If Not (IsDBNull(m_pFeature.Value(lIndex))) Then
-                        pMap.MapScale = m_pFeature.Value(lIndex)
+                    If Not (IsDBNull(pPageFeature.Value(lIndex))) Then
+                        pMap.MapScale = pPageFeature.Value(lIndex)
                     End If
                 End If
         End Select
@@ -142,7 +141,6 @@ Partial Public Class GarleRenManager
             ByRef Feature As ESRI.ArcGIS.Geodatabase.IFeature) As Integer
         'Finds the Page number associated with the Passed Feature.
         Dim lPageNum As Integer
-        Dim pRow As IRow
         Dim i As Integer
         Dim lPageFeatureOID As Integer
         Dim lPassedFeatureOID As Integer
@@ -150,8 +148,6 @@ Partial Public Class GarleRenManager
         If Not (m_bMapFrameSet) Then
             Err.Raise(vbObjectError + 513, "GarleRenManager.GetPageNumber", "MapFrame has not been set.")
         End If
-
-        pRow = Feature
 
         lPageNum = 0
         lPassedFeatureOID = Feature.OID
@@ -181,7 +177,6 @@ Partial Public Class GarleRenManager
         'Returns the Index Layer feature associated with the submitted
         Dim pGeoFC As IGeoFeatureLayer
         Dim pFC As IFeatureClass
-        Dim pNewFeature As IFeature
         Dim lPageNumber As Integer
 
         lPageNumber = PageNumber
@@ -209,20 +204,16 @@ Partial Public Class GarleRenManager
             pFC = m_pFeatureLayer.FeatureClass
         End If
 
-        pNewFeature = pFC.GetFeature(m_pPageFeatures.GetProperty(CStr(lPageNumber)))
-        GetPageFeature = pNewFeature
+        GetPageFeature = pFC.GetFeature(m_pPageFeatures.GetProperty(CStr(lPageNumber)))
     End Function
     Private Function GetAdjacentLabelText( _
                                             ByRef pFeature As IFeature, _
                                                   PageNumber As Integer, _
                                                   AdjacentPageNumber As Integer) As String
 
-        Dim i As Integer
         Dim j As Integer
         Dim bCurrentFlag As Boolean
         Dim bAdjacentFlag As Boolean
-        Dim vTemp As Object
-        Dim lPrevSectionPgCount As Integer
         Dim lPrevSectionPgNum As Integer
         Dim lCurrentPageNum As Integer
         Dim lCurrentAdjPageNum As Integer
@@ -234,26 +225,14 @@ Partial Public Class GarleRenManager
         Dim pRow As IRow
         Dim pTOCPgMgr As New MLCTOCLayouts.MLCTOCLayoutsManager
         Dim pBKLayoutMgr As FENDEVEXBookLayouts.FENDEVEXBookLayoutManager
-        Dim l As Integer
-        Dim sTemp As String
         Dim sCurrentName As String
         Dim sCurrentSectionKey As String
-        Dim sCombo As String
-        Dim sADJText As String
         Dim vTest As Boolean
         Dim sTestName As String
-        Dim sTestSectionKey As String
         Dim sSplit() As String
         Dim lOffset As Integer
-        Dim NewPageNumber As Integer
-        Dim NewAdjacentPageNumber As Integer
 
-        NewPageNumber = PageNumber
-        NewAdjacentPageNumber = AdjacentPageNumber
-
-        sTemp = pTOCPgMgr.ActiveType
-
-        Select Case sTemp
+        Select Case pTOCPgMgr.ActiveType
             Case "SectionTemplate"
                 sCurrentName = pTOCPgMgr.ActiveKey
                 pBKLayoutMgr = New FENDEVEXBookLayouts.FENDEVEXBookLayoutManager
@@ -270,11 +249,11 @@ Partial Public Class GarleRenManager
                     sSplit = Split(sTestName, "$")
                     sTestName = sSplit(0)
                     lOffset = CLng(sSplit(1))
-                    If (sTestName = sCurrentName) And (lOffset = NewPageNumber) Then
+                    If (sTestName = sCurrentName) And (lOffset = PageNumber) Then
                         lCurrentPageNum = j
                         bCurrentFlag = True
                     End If
-                    If (sTestName = sCurrentName) And (lOffset = NewAdjacentPageNumber) Then
+                    If (sTestName = sCurrentName) And (lOffset = AdjacentPageNumber) Then
                         lCurrentAdjPageNum = j
                         bAdjacentFlag = True
                     End If
@@ -289,12 +268,9 @@ Partial Public Class GarleRenManager
                 pProps.Add(lPrevSectionPgNum + lCurrentPageNum - 1, "PAGE_NUMBER")
                 pProps.Add(lPrevSectionPgNum + lCurrentAdjPageNum - 1, "ADJACENT_PAGE_NUMBER")
             Case Else
-                pProps.Add(NewPageNumber, "PAGE_NUMBER")
-                pProps.Add(NewAdjacentPageNumber, "ADJACENT_PAGE_NUMBER")
+                pProps.Add(PageNumber, "PAGE_NUMBER")
+                pProps.Add(AdjacentPageNumber, "ADJACENT_PAGE_NUMBER")
         End Select
-
-        sCombo = m_sAdjacentText
-        sADJText = m_sAdjacentText
 
         pNewFC = m_pFeatureLayer.FeatureClass
 
@@ -311,9 +287,9 @@ Partial Public Class GarleRenManager
 
         ' If the adjacent text does not verify as an expression, an empty label is returned
         ' rather than raising an error.
-        vTest = m_pExpressionEvaluator.VerifyExpression(pTable, sCombo)
+        vTest = m_pExpressionEvaluator.VerifyExpression(pTable, m_sAdjacentText)
         If vTest Then
-            GetAdjacentLabelText = m_pExpressionEvaluator.MakeLabel(pTable, pRow, sADJText, pProps)
+            GetAdjacentLabelText = m_pExpressionEvaluator.MakeLabel(pTable, pRow, m_sAdjacentText, pProps)
         Else
             GetAdjacentLabelText = ""
         End If
@@ -322,7 +298,6 @@ Partial Public Class GarleRenManager
 
     Public Sub RemoveAdjacentLabels()
 
-        Dim vTemp As Object
         Dim j As Integer
         Dim pApp As ESRI.ArcGIS.framework.IApplication
         Dim pMxDoc As IMxDocument
@@ -337,8 +312,7 @@ Partial Public Class GarleRenManager
 
         ' AppRef returns the application this add-in is running in, so this only works inside
         ' that process.
-        vTemp = CreateObject("esriFramework.AppRef")
-        pApp = vTemp
+        pApp = CreateObject("esriFramework.AppRef")
 
         pMxDoc = pApp.Document
         pMap = m_pMapFrame.Map
@@ -370,21 +344,19 @@ Partial Public Class GarleRenManager
     End Sub
     Private Function PaddedPageNumberFormatString(ByRef MaxPageNumber As Double) As String
         Dim j As Integer
-        Dim sStringFormat As String
         Dim sString As String
-        Dim sUserText As String
+        Dim sFormat As String
 
-        sStringFormat = "0"
         ' One "0" is made per character of the number's text, so 250 gives "000". A fractional
         ' value such as 12.5 also counts the decimal point and gives "0000".
         sString = CStr(MaxPageNumber)
 
-        sUserText = ""
+        sFormat = ""
         For j = 1 To Len(sString)
-            sUserText = sUserText + "0"
+            sFormat = sFormat + "0"
         Next j
 
-        PaddedPageNumberFormatString = sUserText
+        PaddedPageNumberFormatString = sFormat
 
     End Function
 
@@ -530,7 +502,6 @@ Partial Public Class GarleRenManager
         Dim sQuery As String
         Dim i As Integer
         Dim bTocUpdate As Boolean
-        Dim bAddFeature As Boolean
         Dim pCurrentLayer As IFeatureLayer
         Dim pDefinitionQueryLayer As IFeatureLayerDefinition2
         Dim pContentsView As IContentsView

@@ -34,17 +34,15 @@ Partial Public Class GarleRenManager
         Dim bCanDrawPages As Boolean
         Dim bOK As Boolean
 		
-		Dim pEnumElement As IEnumElement
 		Dim pElement As IElement
 		Dim pElProp As IElementProperties
-		Dim pTestPropSet As IPropertySet
 		Dim pParentPropSet As IPropertySet
 		Dim pMapLogicProps As IPropertySet
         Dim pMapSeriesProps As IPropertySet
 		
 		Dim pFeatLayer As IFeatureLayer
 		
-		Dim ParcelIndexLayer As String
+		Dim sIndexLayerName As String
 		
 		bOK = False
 		
@@ -66,10 +64,10 @@ Partial Public Class GarleRenManager
 		bCanDrawPages = pMapSeriesProps.GetProperty("CanDrawPages")
 		bOK = bCanDrawPages
 		
-		ParcelIndexLayer = CStr(pMapSeriesProps.GetProperty("IndexLayerName"))
+		sIndexLayerName = CStr(pMapSeriesProps.GetProperty("IndexLayerName"))
 		
 		If bCanDrawPages = True Then
-			pFeatLayer = FindFeatureLayer(ParcelIndexLayer, MapFrame.Map)
+			pFeatLayer = FindFeatureLayer(sIndexLayerName, MapFrame.Map)
 			
 			If pFeatLayer Is Nothing Then
 				bOK = False
@@ -97,10 +95,8 @@ Partial Public Class GarleRenManager
 		Dim OK As Boolean
 		Dim bCanName As Boolean
 		
-		Dim pEnumElement As IEnumElement
 		Dim pElement As IElement
 		Dim pElProp As IElementProperties
-		Dim pTestPropSet As IPropertySet
 		Dim pParentPropSet As IPropertySet
 		Dim pMapLogicProps As IPropertySet
 		Dim pMapSeriesProps As IPropertySet
@@ -111,7 +107,7 @@ Partial Public Class GarleRenManager
 		Dim NameField As String
 		Dim pFeatClass As IFeatureClass
 		
-		Dim ParcelIndexLayer As String
+		Dim sIndexLayerName As String
 		
 		Dim lVersion As Integer
 		
@@ -153,7 +149,7 @@ Partial Public Class GarleRenManager
 			Exit Function
 		End If
 		
-        ParcelIndexLayer = CStr(pMapSeriesProps.GetProperty("IndexLayerName"))
+        sIndexLayerName = CStr(pMapSeriesProps.GetProperty("IndexLayerName"))
         NameField = CStr(pMapSeriesProps.GetProperty("PageNameFieldName"))
 
 		' "<None>" is the stored value meaning no page name field was chosen.
@@ -163,7 +159,7 @@ Partial Public Class GarleRenManager
 			Exit Function
 		End If
 
-        pFeatLayer = FindFeatureLayer(ParcelIndexLayer, MapFrame.Map)
+        pFeatLayer = FindFeatureLayer(sIndexLayerName, MapFrame.Map)
 
         If pFeatLayer Is Nothing Then
             OK = False
@@ -241,11 +237,7 @@ Partial Public Class GarleRenManager
 	End Sub
 	
 	Public Function MakeSeriesProperties() As IPropertySet
-		Dim PropsSet As IPropertySet
-		
-		PropsSet = NewSeriesProperties
-		
-		MakeSeriesProperties = PropsSet
+		MakeSeriesProperties = NewSeriesProperties
 		Exit Function
 		
 	End Function

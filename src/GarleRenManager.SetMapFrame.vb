@@ -27,7 +27,7 @@ Partial Public Class GarleRenManager
     ''' and is rebuilt from the index layer otherwise.
     ''' </summary>
     Public Sub SetMapFrame(ByRef MapFrame As IMapFrame)
-        Dim bHasPageProperties As Boolean = False
+        Dim bIsPageCountCurrent As Boolean = False
         Dim bUpdatePageCount As Boolean = False
         Dim rValue As System.DateTime
         Dim lSeriesVersion As Integer
@@ -48,11 +48,11 @@ Partial Public Class GarleRenManager
             pElemProps = pElement
             Dim pPropSet As IPropertySet
             pPropSet = pElemProps.CustomProperty
-            Dim pSelriNexProperties As IPropertySet
+            Dim pMapLogicProperties As IPropertySet
             ' The settings are nested: the element's custom property holds "MapLogicProperties",
             ' which holds "MapSeriesProperties".
-            pSelriNexProperties = pPropSet.GetProperty("MapLogicProperties")
-            MapSeriesProperties = pSelriNexProperties.GetProperty("MapSeriesProperties")
+            pMapLogicProperties = pPropSet.GetProperty("MapLogicProperties")
+            MapSeriesProperties = pMapLogicProperties.GetProperty("MapSeriesProperties")
             m_sIndexLayerName = MapSeriesProperties.GetProperty("IndexLayerName")
             m_bSortIndex = MapSeriesProperties.GetProperty("SortIndex")
             m_bReverseSort = MapSeriesProperties.GetProperty("ReverseSort")
@@ -576,8 +576,8 @@ Partial Public Class GarleRenManager
             ' Version 1 settings are always rebuilt rather than read from the stored page cache.
             If lSeriesVersion = 1 Then bUpdatePageCount = True
             If Not bUpdatePageCount Then
-                bHasPageProperties = MapSeriesProperties.GetProperty("IsPageCountCurrent")
-                If bHasPageProperties Then
+                bIsPageCountCurrent = MapSeriesProperties.GetProperty("IsPageCountCurrent")
+                If bIsPageCountCurrent Then
                     rValue = MapSeriesProperties.GetProperty("LastPageCountUpdate")
                     ' Cached pages are reused only while they are under 600 seconds (ten minutes)
                     ' old. The check is strict: a list stored 599 seconds ago is reused, and one
@@ -711,7 +711,7 @@ Partial Public Class GarleRenManager
                         If m_bReverseSort Then
                             s = VB6.GetItemString(frmTempRes.lstSorter, frmTempRes.lstSorter.Items.Count - 1 - i)
                         Else
-                            s = VB6.GetItemString(frmTempRes.lstSorter, CInt(i))
+                            s = VB6.GetItemString(frmTempRes.lstSorter, i)
                         End If
                         sParts = Split(s, "$$")
                         lOID = CLng(sParts(1))
@@ -757,12 +757,11 @@ Partial Public Class GarleRenManager
                 Dim pPSet As IPropertySet
                 ' A copy is stored so that later changes to m_pPageFeatures do not alter the
                 ' cached collection held in the frame's settings.
-                pPSet = pOCopy.Copy(CType(m_pPageFeatures, IPropertySet))
+                pPSet = pOCopy.Copy(m_pPageFeatures)
                 MapSeriesProperties.SetProperty("CurrentPageCollection", pPSet)
-                Dim vResult As Object
                 ' Writes the updated settings back to the frame, so the cache survives for the
                 ' next call.
-                vResult = SetSeriesProperties(MapFrame, MapSeriesProperties)
+                SetSeriesProperties(MapFrame, MapSeriesProperties)
             End If
             ' This flag is set only after everything above succeeded, or at the "<None>" early
             ' exit.
