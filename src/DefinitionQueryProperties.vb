@@ -305,13 +305,10 @@ Friend Class DefinitionQueryProperties
             Exit Sub
         End If
 
-        Dim pType As Type
-        Dim appRef As Object
         ' Gets the running application through its AppRef ProgID; its hWnd is passed so the query
         ' builder opens as a child of that window.
-        appRef = CreateObject("esriFramework.AppRef")
         Dim pApplication As IApplication
-        pApplication = appRef
+        pApplication = CreateObject("esriFramework.AppRef")
 
         Dim pOC As IObjectCopy
         pOC = New ObjectCopy

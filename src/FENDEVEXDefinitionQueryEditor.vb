@@ -47,7 +47,7 @@ Imports ESRI.ArcGIS.esriSystem
         frmDefQuery.m_pMapFrame = m_pMapFrame
         frmDefQuery.m_pIndexLayer = m_pIndexLayer
         frmDefQuery.m_pDefinitionQueryProperties = m_pDefinitionQueryProperties
-        ' The dialog starts from the name the caller passed in.
+        ' The dialog's Load replaces this name with the one stored under "LayerName".
         frmDefQuery.m_sLayerName = sLayerName
 
         ' ShowDialog is modal, so the code below only runs after the dialog has closed.

@@ -10,7 +10,7 @@ Imports ESRI.ArcGIS.Geometry
 Imports ESRI.ArcGIS.ArcMapUI
 Imports stdole
 
-Partial Friend Module General_Functions
+Friend Module General_Functions
 
     Public Declare Function GetDeviceCaps Lib "gdi32" (ByVal hDC As Integer, ByVal nIndex As Integer) As Integer
 
@@ -38,13 +38,13 @@ Partial Friend Module General_Functions
     ''' </summary>
     Public Function HasMapSeriesProperties(ByRef MapFrame As IMapFrame) As Boolean
         ' Returns True if the passed MapFrame has
-        ' a "MapLogicProperties" object.
+        ' a "MapSeriesProperties" object.
 
         Dim pElement As IElement
         Dim pProperties As IPropertySet
 
         Dim pMapFrameLogic As IPropertySet
-        Dim pSeriesProperites As IPropertySet
+        Dim pSeriesProperties As IPropertySet
 
         HasMapSeriesProperties = False
 
@@ -58,8 +58,8 @@ Partial Friend Module General_Functions
             ' stays Nothing and the result stays False. This handler stays active until the
             ' function exits.
             On Error Resume Next
-            pSeriesProperites = pMapFrameLogic.GetProperty("MapSeriesProperties")
-            If TypeName(pSeriesProperites) <> "Nothing" Then
+            pSeriesProperties = pMapFrameLogic.GetProperty("MapSeriesProperties")
+            If TypeName(pSeriesProperties) <> "Nothing" Then
                 ' A non-Nothing entry is not enough; a value of any other type also gives False.
                 If TypeOf pMapFrameLogic.GetProperty("MapSeriesProperties") Is IPropertySet Then
                     HasMapSeriesProperties = True
@@ -164,32 +164,31 @@ Partial Friend Module General_Functions
         pProperties.SetProperty("LabelAdjacent", True)
         pProperties.SetProperty("AdjacentText", sADJACENT_PAGE_TEXT_NUMBER)
 
-        Dim pAdjacentSymbolTmp, pAdjacentSymbolTop, pAdjacentSymbolBottom, pAdjacentSymbolLeft, pAdjacentSymbolRight As ISymbol
+        Dim pAdjacentSymbolTop, pAdjacentSymbolBottom, pAdjacentSymbolLeft, pAdjacentSymbolRight As ISymbol
         Dim pClone As IClone
         Dim pRgbColor As IColor
         Dim pLabelProperties As IPropertySet
         Dim pUseFillSymbol As IFillSymbol
-        Dim pSymbol As stdole.IFontDisp
+        Dim pFont As stdole.IFontDisp
         Dim pGrayColor As IGrayColor
-        pSymbol = New stdole.StdFont
-        pSymbol.Size = 12
-        pSymbol.Name = "Helvetica"
+        pFont = New stdole.StdFont
+        pFont.Size = 12
+        pFont.Name = "Helvetica"
 
         pRgbColor = New RgbColor
         pRgbColor.RGB = RGB(0, 0, 0)
 
         Dim pTextSymbol As ITextSymbol = New TextSymbol
-        pTextSymbol.Font = pSymbol
+        pTextSymbol.Font = pFont
         pTextSymbol.Color = pRgbColor
         ' Str puts a leading space before a positive number, so the text gets two spaces, e.g.
         ' "Helvetica  12" for a size of 12.
-        pTextSymbol.Text = pSymbol.Name & " " & Str(pTextSymbol.Size)
+        pTextSymbol.Text = pFont.Name & " " & Str(pTextSymbol.Size)
         pTextSymbol.VerticalAlignment = esriTextVerticalAlignment.esriTVACenter
         pTextSymbol.HorizontalAlignment = esriTextHorizontalAlignment.esriTHACenter
 
         ' The shared "AdjacentSymbol" entry is this text symbol object itself.
-        pAdjacentSymbolTmp = pTextSymbol
-        pProperties.SetProperty("AdjacentSymbol", pAdjacentSymbolTmp)
+        pProperties.SetProperty("AdjacentSymbol", pTextSymbol)
 
         pProperties.SetProperty("UniformAdjacentSymbol", True)
 
@@ -240,8 +239,7 @@ Partial Friend Module General_Functions
         pGrayColor.Level = 150
         pUseFillSymbol = New SimpleFillSymbol
         pUseFillSymbol.Color = pGrayColor
-        pAdjacentSymbolTmp = pUseFillSymbol
-        pProperties.SetProperty("MaskSymbol", pAdjacentSymbolTmp)
+        pProperties.SetProperty("MaskSymbol", pUseFillSymbol)
 
         ' Stored as Short rather than Integer, so the value keeps a 16-bit type in the set.
         pProperties.SetProperty("MaskTransparency", CShort(0))
@@ -291,7 +289,7 @@ Partial Friend Module General_Functions
         ' Get a reference to the Propset, create it if it doesn't exist.
 
         Dim pSubPropertySet As IPropertySet
-        Dim pMapDocProps As IPropertySet
+        Dim pCustomProps As IPropertySet
         Dim pElement As IElement
         Dim pElementProps As IElementProperties
 
@@ -301,14 +299,14 @@ Partial Friend Module General_Functions
         pElementProps = pElement
         If Not HasMapLogicProperties(pElement) Then
             If IsNothing(pElementProps.CustomProperty) Then
-                pMapDocProps = New PropertySet
-                pElementProps.CustomProperty = pMapDocProps
+                pCustomProps = New PropertySet
+                pElementProps.CustomProperty = pCustomProps
             Else
                 If TypeOf pElementProps.CustomProperty Is IPropertySet Then
-                    pMapDocProps = pElementProps.CustomProperty
+                    pCustomProps = pElementProps.CustomProperty
                 Else
-                    pMapDocProps = New PropertySet
-                    pElementProps.CustomProperty = pMapDocProps
+                    pCustomProps = New PropertySet
+                    pElementProps.CustomProperty = pCustomProps
                 End If
             End If
 
@@ -316,13 +314,13 @@ Partial Friend Module General_Functions
             pSubPropertySet = New PropertySet
             ' Only reached when "MapLogicProperties" is missing. Other keys already in a
             ' property-set CustomProperty are kept.
-            pMapDocProps.SetProperty("MapLogicProperties", pSubPropertySet)
+            pCustomProps.SetProperty("MapLogicProperties", pSubPropertySet)
 
         Else
             ' Reusing the existing set keeps any other entries it holds; only
             ' "MapSeriesProperties" is overwritten.
-            pMapDocProps = pElementProps.CustomProperty
-            pSubPropertySet = pMapDocProps.GetProperty("MapLogicProperties")
+            pCustomProps = pElementProps.CustomProperty
+            pSubPropertySet = pCustomProps.GetProperty("MapLogicProperties")
         End If
 
         ' Add all larger sets into the smaller sets.
@@ -341,13 +339,13 @@ Partial Friend Module General_Functions
 
         Dim pElement As IElement
         Dim pElementProps As IElementProperties
-        Dim pMapDocProps As IPropertySet
+        Dim pCustomProps As IPropertySet
 
         pElement = pMapFrame
         pElementProps = pElement
         If HasMapSeriesProperties(pMapFrame) Then
-            pMapDocProps = pElementProps.CustomProperty
-            Dim pMapFrameLogic As IPropertySet = pMapDocProps.GetProperty("MapLogicProperties")
+            pCustomProps = pElementProps.CustomProperty
+            Dim pMapFrameLogic As IPropertySet = pCustomProps.GetProperty("MapLogicProperties")
             pMapFrameLogic.RemoveProperty("MapSeriesProperties")
         End If
         Exit Sub
@@ -630,15 +628,13 @@ Partial Friend Module General_Functions
     Public Function FindMaskLayer(ByRef sLayerName As String, ByRef pMap As ESRI.ArcGIS.Carto.IMap) As IMaskLayer
         Dim i As Short
         Dim pLayer As ILayer
-        Dim pMapLayer As IMaskLayer
         For i = 0 To pMap.LayerCount - 1
 
             If TypeOf pMap.Layer(i) Is IMaskLayer Then
 
                 pLayer = pMap.Layer(i)
                 If UCase(pLayer.Name) = UCase(sLayerName) Then
-                    pMapLayer = pLayer
-                    FindMaskLayer = pMapLayer
+                    FindMaskLayer = pLayer
                     Exit Function
                 End If
             End If

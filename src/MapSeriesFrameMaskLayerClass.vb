@@ -43,7 +43,7 @@ Imports ESRI.ArcGIS.Carto
             m_pMaskSymbol = pFillSymbol
             ' If anything above throws, the Catch only traces, and later fields may stay Nothing.
             m_pDisplayFilter = New TransparencyDisplayFilterClass
-            m_pDisplayFilter.Transparency = 255 - m_iTransparency * 255 / (100)
+            m_pDisplayFilter.Transparency = 255 - m_iTransparency * 255 / 100
         Catch ex As Exception
             Trace.WriteLine(ex.Message)
         End Try
@@ -112,7 +112,7 @@ Imports ESRI.ArcGIS.Carto
             Exit Sub
         End If
         m_iTransparency = Stream.Read
-        m_pDisplayFilter.Transparency = 255 - m_iTransparency * 255 / (100)
+        m_pDisplayFilter.Transparency = 255 - m_iTransparency * 255 / 100
         m_iScale = Stream.Read
         m_pMaskSymbol = Stream.Read
         m_pMaskShape = Stream.Read
@@ -222,7 +222,7 @@ Imports ESRI.ArcGIS.Carto
             ' This maps 0–100 onto 255–0 of the filter. For example, 50 gives 255 - 50*255/100 =
             ' 127.5, which rounds to 128 when stored as a Short. 0 gives 255 (opaque) and 100
             ' gives 0.
-            m_pDisplayFilter.Transparency = 255 - m_iTransparency * 255 / (100)
+            m_pDisplayFilter.Transparency = 255 - m_iTransparency * 255 / 100
         End Set
     End Property
     ''' <summary>
@@ -334,7 +334,7 @@ Imports ESRI.ArcGIS.Carto
         Set(ByVal value As Short)
             ' Stored as the ILayerEffects.Transparency setter stores it, filter level included.
             m_iTransparency = value
-            m_pDisplayFilter.Transparency = 255 - m_iTransparency * 255 / (100)
+            m_pDisplayFilter.Transparency = 255 - m_iTransparency * 255 / 100
         End Set
     End Property
 #End Region
