@@ -28,7 +28,7 @@ Partial Public Class GarleRenManager
 
         Dim pActiveView As IActiveView
         Dim pMyProperties As IPropertySet
-        Dim pElementProperties2 As IElementProperties
+        Dim pElementProperties As IElementProperties
         Dim pElement As IElement
 
         pMap = m_pMapFrame.Map
@@ -37,9 +37,9 @@ Partial Public Class GarleRenManager
 
         pElement = CType(m_pMapFrame, IElement)
 
-        pElementProperties2 = CType(pElement, IElementProperties)
+        pElementProperties = CType(pElement, IElementProperties)
 
-        pMyProperties = CType(pElementProperties2.CustomProperty, IPropertySet)
+        pMyProperties = CType(pElementProperties.CustomProperty, IPropertySet)
 
         Dim pLogicProperties As IPropertySet
         pLogicProperties = CType(pMyProperties.GetProperty("MapLogicProperties"), IPropertySet)
@@ -220,11 +220,11 @@ Partial Public Class GarleRenManager
                     NewElement = MakeAdjacentLabel(pNextFeature, pMap, pActiveView, aLabel)
 
                     If Not NewElement Is Nothing Then
-                        pElementProperties2 = CType(NewElement, IElementProperties)
+                        pElementProperties = CType(NewElement, IElementProperties)
                         ' The side and angle are read from the element name that MakeAdjacentLabel
                         ' gave the element. The tests run in the order TOP, BOTTOM, LEFT, RIGHT,
                         ' so a name is filed under the first of these it contains.
-                        elementpropertyname = pElementProperties2.Name
+                        elementpropertyname = pElementProperties.Name
 
                         If InStr(1, elementpropertyname, "TOP", CompareMethod.Text) > 0 Then
 
@@ -277,7 +277,7 @@ Partial Public Class GarleRenManager
         'Loop through the four best collections and choose the best element(s)
         Dim smallestdif As Double
         Dim index As Integer
-        Dim Dif As Double
+        Dim dAngle As Double
 
         Dim ElementIndex As Object
 
@@ -290,8 +290,8 @@ Partial Public Class GarleRenManager
                     NewElement = TL.Item(1)
 
                     pTextElement = CType(NewElement, ITextElement)
-                    pElementProperties2 = CType(NewElement, IElementProperties)
-                    aLabel = pElementProperties2.Name
+                    pElementProperties = CType(NewElement, IElementProperties)
+                    aLabel = pElementProperties.Name
 
                     'Check for a corner
                     If InStr(1, aLabel, "ISCORNER", CompareMethod.Text) <= 0 Then
@@ -307,8 +307,8 @@ Partial Public Class GarleRenManager
                         'get the element
                         NewElement = TL.Item(ElementIndex)
 
-                        pElementProperties2 = CType(NewElement, IElementProperties)
-                        aLabel = pElementProperties2.Name
+                        pElementProperties = CType(NewElement, IElementProperties)
+                        aLabel = pElementProperties.Name
 
                         aLabel = Replace(aLabel, "TOP", "")
                         aLabel = Replace(aLabel, "ISCORNER", "")
@@ -317,13 +317,13 @@ Partial Public Class GarleRenManager
                         ' number, otherwise CDbl throws. The top side ranks candidates by their
                         ' distance from 90. For example, names TOP75 and TOP100 give 15 and 10, so
                         ' the second one wins.
-                        Dif = CDbl(aLabel)
+                        dAngle = CDbl(aLabel)
 
                         ' The strict less-than keeps the earliest candidate when two are equally
                         ' close.
-                        If Math.Abs(Dif - 90) < smallestdif Then
+                        If Math.Abs(dAngle - 90) < smallestdif Then
                             index = CInt(ElementIndex)
-                            smallestdif = Math.Abs(Dif - 90)
+                            smallestdif = Math.Abs(dAngle - 90)
                         End If
                     Next
                     ' A side gets a best label only if its closest candidate is within 30 of the
@@ -349,8 +349,8 @@ Partial Public Class GarleRenManager
                     NewElement = BL.Item(1)
 
                     pTextElement = CType(NewElement, ITextElement)
-                    pElementProperties2 = CType(NewElement, IElementProperties)
-                    aLabel = pElementProperties2.Name
+                    pElementProperties = CType(NewElement, IElementProperties)
+                    aLabel = pElementProperties.Name
 
                     'Check for a corner
                     If InStr(1, aLabel, "ISCORNER", CompareMethod.Text) <= 0 Then
@@ -365,19 +365,19 @@ Partial Public Class GarleRenManager
                         'get the element
                         NewElement = BL.Item(ElementIndex)
 
-                        pElementProperties2 = CType(NewElement, IElementProperties)
-                        aLabel = pElementProperties2.Name
+                        pElementProperties = CType(NewElement, IElementProperties)
+                        aLabel = pElementProperties.Name
 
                         aLabel = Replace(aLabel, "BOTTOM", "")
                         aLabel = Replace(aLabel, "ISCORNER", "")
 
-                        Dif = CDbl(aLabel)
+                        dAngle = CDbl(aLabel)
 
                         ' The bottom side targets -90. For example, BOTTOM-100 gives abs(-100 +
                         ' 90) = 10.
-                        If Math.Abs(Dif + 90) < smallestdif Then
+                        If Math.Abs(dAngle + 90) < smallestdif Then
                             index = CInt(ElementIndex)
-                            smallestdif = Math.Abs(Dif + 90)
+                            smallestdif = Math.Abs(dAngle + 90)
                         End If
                     Next
                     If smallestdif <= 30 Then
@@ -412,18 +412,18 @@ Partial Public Class GarleRenManager
                         'get the element
                         NewElement = LL.Item(ElementIndex)
 
-                        pElementProperties2 = CType(NewElement, IElementProperties)
-                        aLabel = pElementProperties2.Name
+                        pElementProperties = CType(NewElement, IElementProperties)
+                        aLabel = pElementProperties.Name
 
                         aLabel = Replace(aLabel, "LEFT", "")
 
                         ' The sign is dropped before comparing with 180, so -170 and 170 both
                         ' count as 10 away.
-                        Dif = Math.Abs(CDbl(aLabel))
+                        dAngle = Math.Abs(CDbl(aLabel))
 
-                        If Math.Abs(Dif - 180) < smallestdif Then
+                        If Math.Abs(dAngle - 180) < smallestdif Then
                             index = CInt(ElementIndex)
-                            smallestdif = Math.Abs(Dif - 180)
+                            smallestdif = Math.Abs(dAngle - 180)
                         End If
                     Next
                     If smallestdif <= 30 Then
@@ -455,18 +455,18 @@ Partial Public Class GarleRenManager
                         'get the element
                         NewElement = RL.Item(ElementIndex)
 
-                        pElementProperties2 = CType(NewElement, IElementProperties)
-                        aLabel = pElementProperties2.Name
+                        pElementProperties = CType(NewElement, IElementProperties)
+                        aLabel = pElementProperties.Name
 
                         aLabel = Replace(aLabel, "RIGHT", "")
 
                         ' The right side targets 0 with the sign dropped. For example, RIGHT-20
                         ' and RIGHT20 both give 20.
-                        Dif = Math.Abs(CDbl(aLabel))
+                        dAngle = Math.Abs(CDbl(aLabel))
 
-                        If Math.Abs(Dif - 0) < smallestdif Then
+                        If Math.Abs(dAngle - 0) < smallestdif Then
                             index = CInt(ElementIndex)
-                            smallestdif = Math.Abs(Dif - 0)
+                            smallestdif = Math.Abs(dAngle - 0)
                         End If
                     Next
                     If smallestdif <= 30 Then
@@ -495,11 +495,11 @@ Partial Public Class GarleRenManager
                         'get the element
                         NewElement = TL.Item(ElementIndex)
 
-                        pElementProperties2 = CType(NewElement, IElementProperties)
+                        pElementProperties = CType(NewElement, IElementProperties)
                         ' Every placed label on one side gets the same name, built from the map
                         ' name and the side. This replaces the angle encoding, so the names can no
                         ' longer be ranked after this point.
-                        pElementProperties2.Name = pMap.Name & "_MLCADJACENTPAGELISTING_TOP"
+                        pElementProperties.Name = pMap.Name & "_MLCADJACENTPAGELISTING_TOP"
 
 
                         'add element to graphics container
@@ -512,8 +512,8 @@ Partial Public Class GarleRenManager
                         'get the element
                         NewElement = BL.Item(ElementIndex)
 
-                        pElementProperties2 = CType(NewElement, IElementProperties)
-                        pElementProperties2.Name = pMap.Name & "_MLCADJACENTPAGELISTING_BOTTOM"
+                        pElementProperties = CType(NewElement, IElementProperties)
+                        pElementProperties.Name = pMap.Name & "_MLCADJACENTPAGELISTING_BOTTOM"
 
                         'add element to graphics container
                         pGraphicsContainer.AddElement(NewElement, 0)
@@ -525,8 +525,8 @@ Partial Public Class GarleRenManager
                         'get the element
                         NewElement = LL.Item(ElementIndex)
 
-                        pElementProperties2 = CType(NewElement, IElementProperties)
-                        pElementProperties2.Name = pMap.Name & "_MLCADJACENTPAGELISTING_LEFT"
+                        pElementProperties = CType(NewElement, IElementProperties)
+                        pElementProperties.Name = pMap.Name & "_MLCADJACENTPAGELISTING_LEFT"
 
                         'add element to graphics container
                         pGraphicsContainer.AddElement(NewElement, 0)
@@ -538,8 +538,8 @@ Partial Public Class GarleRenManager
                         'get the element
                         NewElement = RL.Item(ElementIndex)
 
-                        pElementProperties2 = CType(NewElement, IElementProperties)
-                        pElementProperties2.Name = pMap.Name & "_MLCADJACENTPAGELISTING_RIGHT"
+                        pElementProperties = CType(NewElement, IElementProperties)
+                        pElementProperties.Name = pMap.Name & "_MLCADJACENTPAGELISTING_RIGHT"
 
                         'add element to graphics container
                         pGraphicsContainer.AddElement(NewElement, 0)
@@ -561,12 +561,12 @@ Partial Public Class GarleRenManager
                         If TL.Count = 1 Then
                             'use the only label in the top collection
                             NewElement = TL.Item(1)
-                            pElementProperties2 = CType(NewElement, IElementProperties)
-                            aLabel = pElementProperties2.Name
+                            pElementProperties = CType(NewElement, IElementProperties)
+                            aLabel = pElementProperties.Name
 
                             'Check for a corner
                             If InStr(1, aLabel, "ISCORNER", CompareMethod.Text) <= 0 Then
-                                pElementProperties2.Name = pMap.Name & "_MLCADJACENTPAGELISTING_TOP"
+                                pElementProperties.Name = pMap.Name & "_MLCADJACENTPAGELISTING_TOP"
 
                                 'add element to graphics container
                                 pGraphicsContainer.AddElement(NewElement, 0)
@@ -581,24 +581,24 @@ Partial Public Class GarleRenManager
                                 'get the element
                                 NewElement = TL.Item(ElementIndex)
 
-                                pElementProperties2 = CType(NewElement, IElementProperties)
-                                aLabel = pElementProperties2.Name
+                                pElementProperties = CType(NewElement, IElementProperties)
+                                aLabel = pElementProperties.Name
 
                                 aLabel = Replace(aLabel, "TOP", "")
                                 aLabel = Replace(aLabel, "ISCORNER", "")
 
-                                Dif = CDbl(aLabel)
+                                dAngle = CDbl(aLabel)
 
-                                If Math.Abs(Dif - 90) < smallestdif Then
+                                If Math.Abs(dAngle - 90) < smallestdif Then
                                     index = CInt(ElementIndex)
-                                    smallestdif = Math.Abs(Dif - 90)
+                                    smallestdif = Math.Abs(dAngle - 90)
                                 End If
                             Next
                             If smallestdif <= 30 Then
                                 'Use the best top and vertical label at element index
                                 NewElement = TL.Item(index)
-                                pElementProperties2 = CType(NewElement, IElementProperties)
-                                pElementProperties2.Name = pMap.Name & "_MLCADJACENTPAGELISTING_TOP"
+                                pElementProperties = CType(NewElement, IElementProperties)
+                                pElementProperties.Name = pMap.Name & "_MLCADJACENTPAGELISTING_TOP"
 
                                 'add the label to the graphics container
                                 pGraphicsContainer.AddElement(NewElement, 0)
@@ -616,13 +616,13 @@ Partial Public Class GarleRenManager
                         If BL.Count = 1 Then
                             'use the only label in the bottom collection
                             NewElement = BL.Item(1)
-                            pElementProperties2 = CType(NewElement, IElementProperties)
-                            aLabel = pElementProperties2.Name
+                            pElementProperties = CType(NewElement, IElementProperties)
+                            aLabel = pElementProperties.Name
 
                             'check for a corner
                             If InStr(1, aLabel, "ISCORNER", CompareMethod.Text) <= 0 Then
 
-                                pElementProperties2.Name = pMap.Name & "_MLCADJACENTPAGELISTING_BOTTOM"
+                                pElementProperties.Name = pMap.Name & "_MLCADJACENTPAGELISTING_BOTTOM"
 
                                 'add the label to the graphic container
                                 pGraphicsContainer.AddElement(NewElement, 0)
@@ -636,24 +636,24 @@ Partial Public Class GarleRenManager
                                 'get the element
                                 NewElement = BL.Item(ElementIndex)
 
-                                pElementProperties2 = CType(NewElement, IElementProperties)
-                                aLabel = pElementProperties2.Name
+                                pElementProperties = CType(NewElement, IElementProperties)
+                                aLabel = pElementProperties.Name
 
                                 aLabel = Replace(aLabel, "BOTTOM", "")
                                 aLabel = Replace(aLabel, "ISCORNER", "")
 
-                                Dif = CDbl(aLabel)
+                                dAngle = CDbl(aLabel)
 
-                                If Math.Abs(Dif + 90) < smallestdif Then
+                                If Math.Abs(dAngle + 90) < smallestdif Then
                                     index = CInt(ElementIndex)
-                                    smallestdif = Math.Abs(Dif + 90)
+                                    smallestdif = Math.Abs(dAngle + 90)
                                 End If
                             Next
                             If smallestdif <= 30 Then
                                 'Use the best bottom and vertical element at element index
                                 NewElement = BL.Item(index)
-                                pElementProperties2 = CType(NewElement, IElementProperties)
-                                pElementProperties2.Name = pMap.Name & "_MLCADJACENTPAGELISTING_BOTTOM"
+                                pElementProperties = CType(NewElement, IElementProperties)
+                                pElementProperties.Name = pMap.Name & "_MLCADJACENTPAGELISTING_BOTTOM"
 
                                 'add the label element to the graphic container
                                 pGraphicsContainer.AddElement(NewElement, 0)
@@ -670,8 +670,8 @@ Partial Public Class GarleRenManager
                         If LL.Count = 1 Then
                             'use the only label in the left collection
                             NewElement = LL.Item(1)
-                            pElementProperties2 = CType(NewElement, IElementProperties)
-                            pElementProperties2.Name = pMap.Name & "_MLCADJACENTPAGELISTING_LEFT"
+                            pElementProperties = CType(NewElement, IElementProperties)
+                            pElementProperties.Name = pMap.Name & "_MLCADJACENTPAGELISTING_LEFT"
 
                             'add the element to the graphics container
                             pGraphicsContainer.AddElement(NewElement, 0)
@@ -684,23 +684,23 @@ Partial Public Class GarleRenManager
                                 'get the element
                                 NewElement = LL.Item(ElementIndex)
 
-                                pElementProperties2 = CType(NewElement, IElementProperties)
-                                aLabel = pElementProperties2.Name
+                                pElementProperties = CType(NewElement, IElementProperties)
+                                aLabel = pElementProperties.Name
 
                                 aLabel = Replace(aLabel, "LEFT", "")
 
-                                Dif = Math.Abs(CDbl(aLabel))
+                                dAngle = Math.Abs(CDbl(aLabel))
 
-                                If Math.Abs(Dif - 180) < smallestdif Then
+                                If Math.Abs(dAngle - 180) < smallestdif Then
                                     index = CInt(ElementIndex)
-                                    smallestdif = Math.Abs(Dif - 180)
+                                    smallestdif = Math.Abs(dAngle - 180)
                                 End If
                             Next
                             If smallestdif <= 30 Then
                                 'Use the best left and horizontal element at element index
                                 NewElement = LL.Item(index)
-                                pElementProperties2 = CType(NewElement, IElementProperties)
-                                pElementProperties2.Name = pMap.Name & "_MLCADJACENTPAGELISTING_LEFT"
+                                pElementProperties = CType(NewElement, IElementProperties)
+                                pElementProperties.Name = pMap.Name & "_MLCADJACENTPAGELISTING_LEFT"
 
                                 'add the element to the graphics container
                                 pGraphicsContainer.AddElement(NewElement, 0)
@@ -715,8 +715,8 @@ Partial Public Class GarleRenManager
                         If RL.Count = 1 Then
                             'use the only label in the right collection
                             NewElement = RL.Item(1)
-                            pElementProperties2 = CType(NewElement, IElementProperties)
-                            pElementProperties2.Name = pMap.Name & "_MLCADJACENTPAGELISTING_RIGHT"
+                            pElementProperties = CType(NewElement, IElementProperties)
+                            pElementProperties.Name = pMap.Name & "_MLCADJACENTPAGELISTING_RIGHT"
 
                             'add the element to the graphics container
                             pGraphicsContainer.AddElement(NewElement, 0)
@@ -729,23 +729,23 @@ Partial Public Class GarleRenManager
                                 'get the element
                                 NewElement = RL.Item(ElementIndex)
 
-                                pElementProperties2 = CType(NewElement, IElementProperties)
-                                aLabel = pElementProperties2.Name
+                                pElementProperties = CType(NewElement, IElementProperties)
+                                aLabel = pElementProperties.Name
 
                                 aLabel = Replace(aLabel, "RIGHT", "")
 
-                                Dif = Math.Abs(CDbl(aLabel))
+                                dAngle = Math.Abs(CDbl(aLabel))
 
-                                If Math.Abs(Dif - 0) < smallestdif Then
+                                If Math.Abs(dAngle - 0) < smallestdif Then
                                     index = CInt(ElementIndex)
-                                    smallestdif = Math.Abs(Dif - 0)
+                                    smallestdif = Math.Abs(dAngle - 0)
                                 End If
                             Next
                             If smallestdif <= 30 Then
                                 'Use the best right and horizontal element at element index
                                 NewElement = RL.Item(index)
-                                pElementProperties2 = CType(NewElement, IElementProperties)
-                                pElementProperties2.Name = pMap.Name & "_MLCADJACENTPAGELISTING_RIGHT"
+                                pElementProperties = CType(NewElement, IElementProperties)
+                                pElementProperties.Name = pMap.Name & "_MLCADJACENTPAGELISTING_RIGHT"
 
                                 'add the element to the graphics container
                                 pGraphicsContainer.AddElement(NewElement, 0)
@@ -761,11 +761,11 @@ Partial Public Class GarleRenManager
 
         pElement = CType(m_pMapFrame, IElement)
 
-        pElementProperties2 = CType(pElement, IElementProperties)
+        pElementProperties = CType(pElement, IElementProperties)
 
         ' The series property set is fetched again from the frame's custom property before the
         ' collected texts are written and saved.
-        pMyProperties = CType(pElementProperties2.CustomProperty, IPropertySet)
+        pMyProperties = CType(pElementProperties.CustomProperty, IPropertySet)
 
         pLogicProperties = CType(pMyProperties.GetProperty("MapLogicProperties"), IPropertySet)
 

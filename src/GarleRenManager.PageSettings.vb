@@ -27,7 +27,7 @@ Partial Public Class GarleRenManager
             Optional ByVal MinimumScale As Double = 0, _
             Optional ByVal MaximumScale As Double = 0)
         Dim pMap As IMap
-        Dim pGeoFC As IGeoFeatureLayer
+        Dim pGeoFeatureLayer As IGeoFeatureLayer
         Dim pFC As IFeatureClass
         Dim pPoly As IPolygon
         Dim pArea As IArea
@@ -43,11 +43,11 @@ Partial Public Class GarleRenManager
 
         pMap = pActiveView
 
-        pGeoFC = pFeatLayer
+        pGeoFeatureLayer = pFeatLayer
         ' With a joined table, the display feature class is used so that joined fields can be
         ' found by name.
         If m_bHasJoinedTable = True Then
-            pFC = pGeoFC.DisplayFeatureClass
+            pFC = pGeoFeatureLayer.DisplayFeatureClass
         Else
             pFC = pFeatLayer.FeatureClass
         End If
@@ -175,7 +175,7 @@ Partial Public Class GarleRenManager
     End Function
     Public Function GetPageFeature(ByRef PageNumber As Integer) As ESRI.ArcGIS.Geodatabase.IFeature
         'Returns the Index Layer feature associated with the submitted
-        Dim pGeoFC As IGeoFeatureLayer
+        Dim pGeoFeatureLayer As IGeoFeatureLayer
         Dim pFC As IFeatureClass
         Dim lPageNumber As Integer
 
@@ -197,9 +197,9 @@ Partial Public Class GarleRenManager
         End If
 
         'Update the Page in the Data Frame
-        pGeoFC = m_pFeatureLayer
+        pGeoFeatureLayer = m_pFeatureLayer
         If m_bHasJoinedTable = True Then
-            pFC = pGeoFC.DisplayFeatureClass
+            pFC = pGeoFeatureLayer.DisplayFeatureClass
         Else
             pFC = m_pFeatureLayer.FeatureClass
         End If
@@ -568,7 +568,7 @@ Partial Public Class GarleRenManager
         Dim pIndexFC As IFeatureClass
         Dim pQueryFC As IFeatureClass
         Dim pDispTable As IDisplayTable
-        Dim pGeoFC As IGeoFeatureLayer
+        Dim pGeoFeatureLayer As IGeoFeatureLayer
         Dim vValue As Object
         Dim vQueryValue As Object
         Dim sAdditionalExpression As String
@@ -584,11 +584,11 @@ Partial Public Class GarleRenManager
 
         sQuery = ""
 
-        pGeoFC = m_pFeatureLayer
+        pGeoFeatureLayer = m_pFeatureLayer
         ' pFeature comes from the index layer, so index fields are looked up on the same class
         ' it was read from. That is the display class when a table is joined.
         If m_bHasJoinedTable = True Then
-            pIndexFC = pGeoFC.DisplayFeatureClass
+            pIndexFC = pGeoFeatureLayer.DisplayFeatureClass
         Else
             pIndexFC = m_pFeatureLayer.FeatureClass
         End If
@@ -598,8 +598,8 @@ Partial Public Class GarleRenManager
         ' A joined query layer is matched on its display class, and its field name is passed
         ' through Quoted.
         If TypeOf pDispTable.DisplayTable Is IRelQueryTable Then
-            pGeoFC = pDefinitionQueryLayer
-            pQueryFC = pGeoFC.DisplayFeatureClass
+            pGeoFeatureLayer = pDefinitionQueryLayer
+            pQueryFC = pGeoFeatureLayer.DisplayFeatureClass
             bIsJoin = True
         Else
             pQueryFC = pDefinitionQueryLayer.FeatureClass
